@@ -1,0 +1,127 @@
+Imports System.IO
+
+Partial Public Class form1
+    Inherits System.Windows.Forms.Form
+
+    Sub readheader()
+        Lblversion.Text = ""
+        Lbllayer.Text = ""
+        Lblbitrate.Text = ""
+        Lblduration.Text = ""
+        Lblartist.Text = ""
+        Lblalbum.Text = ""
+        Lbltitle.Text = ""
+        lblyear.Text = ""
+        Lblcomment.Text = ""
+        Lblheader.Text = ""
+
+        Me.TextArtist.Text = ""
+        Me.TextAlbum.Text = ""
+        Me.TextTitle.Text = ""
+        Me.TextYear.Text = ""
+        Me.TextComments.Text = ""
+
+        ' Clearing comes first, so an empty name or missing file leaves no stale tag shown.
+        If filename = "" Then Exit Sub
+        Dim file As System.IO.FileInfo = _
+              New System.IO.FileInfo(filename)
+
+        If file.Exists Then
+            ' Shorter files cannot hold the 128-byte tag plus any audio.
+            If FileLen(filename) < 129 Then Exit Sub
+        Else
+            Exit Sub
+        End If
+
+
+        ' open file stream
+        fileinput = New FileStream(filename, FileMode.Open, FileAccess.Read)
+        ' create binary stream
+        binaryinput = New BinaryReader(fileinput)
+
+        ' Runs while the stream is still at position 0, before the seek to the tag.
+        GetHeader()
+
+
+
+        ' find ID3V1 at-the-end-of-file section 
+        fileinput.Position = FileLen(filename) - 128
+        ' The ID3v1 tag is the last 128 bytes: "TAG", title 30, artist 30, album 30, year 4,
+        ' comment 30, genre 1, so each offset is the previous one minus its field width.
+        CurrentTag.Tag = New String(binaryinput.ReadChars(3))
+
+        'did we find the tag?
+        If CurrentTag.Tag <> "TAG" Then
+
+        End If
+
+        'populate tag with other data
+        fileinput.Position = FileLen(filename) - 125
+
+        CurrentTag.Songname = New String(binaryinput.ReadChars(30))
+
+        ' Each field is reached by seeking, not by reading on, because ReadChars decodes with the
+        ' reader's default UTF-8 and may use more than one byte per character.
+        fileinput.Position = FileLen(filename) - 95
+        CurrentTag.artist = New String(binaryinput.ReadChars(30))
+
+        fileinput.Position = FileLen(filename) - 65
+        CurrentTag.album = New String(binaryinput.ReadChars(30))
+
+        fileinput.Position = FileLen(filename) - 35
+        CurrentTag.year = New String(binaryinput.ReadChars(4))
+
+        fileinput.Position = FileLen(filename) - 31
+        CurrentTag.comment = New String(binaryinput.ReadChars(30))
+
+        fileinput.Position = FileLen(filename) - 1
+        CurrentTag.genre = New String(binaryinput.ReadChars(1))
+
+        fileinput.Close()
+
+        Me.Lbltitle.Text = CurrentTag.Songname
+        Me.Lblartist.Text = CurrentTag.artist
+        Me.Lblalbum.Text = CurrentTag.album
+        Me.lblyear.Text = CurrentTag.year
+
+        Me.TextTitle.Text = CurrentTag.Songname.TrimEnd()
+        Me.TextArtist.Text = CurrentTag.artist.TrimEnd()
+        Me.TextAlbum.Text = CurrentTag.album.TrimEnd()
+        Me.TextYear.Text = CurrentTag.year.TrimEnd()
+
+        Me.TextComments.Text = CurrentTag.comment.TrimEnd()
+        If CurrentTag.genre <> "" Then
+            ' The genre byte is used directly as a list index, so ComboBox1 items must be in
+            ' genre-number order.
+            Me.ComboBox1.SelectedItem = Me.ComboBox1.Items(Asc(CurrentTag.genre))
+        Else
+            Me.ComboBox1.Text = "Unknown"
+        End If
+
+        If Lblbitrate.Text <> "" Then
+            Dim l As Integer
+            Dim nx2 As Integer
+            Dim kb As Integer
+            Dim time As Double
+            ' kb holds bits in an Integer, so a file over 268,435,455 bytes overflows it.
+            kb = FileLen(filename) * 8
+
+            ' Bitrate is in kbit/s: 4,000,000 bytes at 128 gives 32,000,000 / 128,000 = 250 s,
+            ' shown as "4:10".
+            l = CInt(kb / (CDbl(Lblbitrate.Text) * 1000))
+            nx2 = l Mod 60
+            time = l / 60
+
+            If nx2 < 10 Then
+                Lblduration.Text = Int(time) & ":0" & CStr((nx2))
+            Else
+                Lblduration.Text = Int(time) & ":" & CStr((nx2))
+
+            End If
+        Else
+            Lblbitrate.Text = ""
+        End If
+
+    End Sub
+
+End Class

@@ -1,0 +1,189 @@
+Imports System.Web.Mail
+Imports System.IO
+Imports System.Drawing.Printing
+Partial Public Class form1
+    Inherits System.Windows.Forms.Form
+
+    'Drag and drop from explorer to forms
+    Sub copyexplorerfilesub(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+        Dim tr As TreeView
+        tr = sender
+        Dim s() As String
+        Dim ptlocation As New Point(e.X, e.Y)
+        Dim clientpoint As New Point
+
+        ' e.X and e.Y are screen coordinates, so they must be converted to tree client coordinates
+        ' before GetNodeAt can find the node under the cursor.
+        clientpoint = tr.PointToClient(ptlocation)
+        TreeView1.SelectedNode = CType(sender, TreeView).GetNodeAt(clientpoint)
+        TreeView1.SelectedNode.EnsureVisible()
+        If TreeView1.SelectedNode.ImageIndex = 1 Then
+            Me.selnodeindex = Me.TreeView1.SelectedNode.Index
+        Else
+            Me.selnodeindex = Me.TreeView1.SelectedNode.Parent.Index
+        End If
+
+        ' Only nodes with image index 1 accept drops; for any other node the drop is refused
+        ' before any file is moved.
+        If TreeView1.SelectedNode.ImageIndex <> 1 Then
+            MsgBox("Action not allowed. You must drag files to a folder.", 16 + 32, "Copy error")
+            TreeView1.Refresh()
+            ListView2.Refresh()
+            tv1drag = False
+            Exit Sub
+        End If
+
+        s = CType(e.Data.GetData(DataFormats.FileDrop), String())
+        Dim fi1 As String
+        Dim mstrdirectory As String
+        For Each fi1 In s
+            Dim strsource As String = s.GetValue(0).ToString
+            Dim finfo1 As New FileInfo(fi1)
+            TextBox1.Text = finfo1.Name
+            ' The destination is C:\ plus the node's FullPath, so the tree's node names must match
+            ' the real folder layout under C:\. File.Move throws if a file with that name already
+            ' exists there.
+            File.Move(finfo1.FullName, "C:\" & TreeView1.SelectedNode.FullPath & "\" & finfo1.Name.ToString)
+            child = New TreeNode(finfo1.Name)
+            ' Image index 3 is not 1, so a newly added file node is never accepted as a drop
+            ' target.
+            child.ImageIndex = 3
+            child.SelectedImageIndex = 3
+            TreeView1.SelectedNode.Nodes.Add(child)
+            TreeView1.HideSelection = False
+            TreeView1.Update()
+            ListView2.Update()
+            ListView2.Refresh()
+        Next
+        ' The list is reloaded once, after every dropped file has been moved.
+        If TreeView1.SelectedNode.ImageIndex = 1 Then
+            mstrdirectory = "C:\" & TreeView1.SelectedNode.FullPath
+            directorysearchorganize(mstrdirectory) 'reload the listview again
+        End If
+    End Sub
+    Private Sub MenuItem41_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem41.Click
+        Process.Start("c:\windows\explorer.exe")
+    End Sub
+    Private Class SortOrder
+        Implements System.Collections.IComparer
+        Private Column As Integer
+        Private secondclick As Boolean
+        Public Sub New(ByVal aColumn As Integer, ByVal asecondclick As Boolean)
+            Column = aColumn
+            secondclick = asecondclick
+        End Sub
+        ''' <summary>
+        ''' With secondclick set, x and y are swapped, which reverses the result and sorts the
+        ''' column in descending order. Subitem text is compared as strings, so "10" sorts before
+        ''' "9".
+        ''' </summary>
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
+            Dim item1 As ListViewItem
+            Dim item2 As ListViewItem
+            If secondclick = False Then
+                item1 = CType(x, ListViewItem)
+                item2 = CType(y, ListViewItem)
+                Return item1.SubItems(Column).Text.CompareTo(item2.SubItems(Column).Text)
+
+            ElseIf secondclick = True Then
+                item1 = CType(y, ListViewItem)
+                item2 = CType(x, ListViewItem)
+                Return item1.SubItems(Column).Text.CompareTo(item2.SubItems(Column).Text)
+            End If
+        End Function
+    End Class
+
+
+End Class
+
+Public Class Emailer
+    Private mTo As String
+    Private mFrom As String
+    Private mSubject As String
+    Private mBodyFormat As System.Web.Mail.MailFormat
+    Private mSmtpServer As String
+
+    Public Property MailTo() As String
+        Get
+            Return Me.mTo
+        End Get
+        Set(ByVal Value As String)
+            Me.mTo = Value
+        End Set
+    End Property
+    Public Property From() As String
+        Get
+            Return Me.mFrom
+        End Get
+        Set(ByVal Value As String)
+            Me.mFrom = Value
+        End Set
+    End Property
+
+    Public Property Subject() As String
+        Get
+            Return Me.mSubject
+        End Get
+        Set(ByVal Value As String)
+            Me.mSubject = Value
+        End Set
+    End Property
+
+    Public Property BodyFormat() As System.Web.Mail.MailFormat
+        Get
+            Return Me.mBodyFormat
+        End Get
+        Set(ByVal Value As System.Web.Mail.MailFormat)
+            Me.mBodyFormat = Value
+        End Set
+    End Property
+
+    Public Property SmtpServer() As String
+        Get
+            Return Me.mSmtpServer
+        End Get
+        Set(ByVal Value As String)
+            Me.mSmtpServer = Value
+        End Set
+    End Property
+
+    Public Function EmailCust(ByVal Email As String, ByVal msgBody As String) As Boolean
+        Dim myMail As New MailMessage
+        ' True here means the mail was sent; the function returns it unchanged.
+        Dim numErrors As Boolean = True
+        Dim strerror As String
+
+        myMail.To = MailTo
+        myMail.From = From
+        myMail.Subject = Subject
+        myMail.BodyFormat = BodyFormat
+        myMail.Body = msgBody
+
+        ' SmtpMail.SmtpServer is shared, so this setting applies to every later send in the
+        ' process.
+        SmtpMail.SmtpServer = SmtpServer
+        Try
+            SmtpMail.Send(myMail)
+        Catch ex As Exception
+            numErrors = False
+            strerror = ex.InnerException.InnerException.Message
+            MsgBox(strerror)
+            Form.ActiveForm.Close()
+            FileClose(1)
+        Finally
+            myMail = Nothing
+            ' Finally also runs after the Catch, so this flag keeps the success message from
+            ' showing after an error.
+            If numErrors = True Then
+                Dim mmsgbox As MsgBoxResult
+                mmsgbox = MsgBox("Email sent successfully!")
+                If mmsgbox = MsgBoxResult.Ok Then
+                    Form.ActiveForm.Close()
+
+                End If
+            End If
+        End Try
+        Return numErrors
+    End Function
+
+End Class
