@@ -344,7 +344,7 @@ Partial Public Class form1
         binaryinput.Close()
 
     End Sub
-    Private Sub TextTitle_Enter(ByVal sender As Object, ByVal e As System.EventArgs) 'puts the write button accessible
+    Private Sub TextTitle_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextTitle.Enter 'puts the write button accessible
         ButtonWriteTag.Enabled = True
     End Sub
     Private Sub ListView2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView2.SelectedIndexChanged
@@ -782,7 +782,7 @@ Partial Public Class form1
     ''' <summary>
     ''' Ticking any field box enables the batch button; unticking never disables it.
     ''' </summary>
-    Private Sub ArtistBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ArtistBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ArtistBox.CheckedChanged
         Dim bVar As Boolean
         bVar = True
 
@@ -791,7 +791,7 @@ Partial Public Class form1
         End If
     End Sub
 
-    Private Sub AlbumBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AlbumBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AlbumBox.CheckedChanged
         Dim bVar As Boolean
         bVar = True
 
@@ -800,7 +800,7 @@ Partial Public Class form1
         End If
     End Sub
 
-    Private Sub YearBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub YearBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles YearBox.CheckedChanged
         Dim bVar As Boolean
         bVar = True
 
@@ -809,7 +809,7 @@ Partial Public Class form1
         End If
     End Sub
 
-    Private Sub GenreBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GenreBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GenreBox.CheckedChanged
         Dim bVar As Boolean
         bVar = True
 

@@ -89,7 +89,7 @@ Partial Public Class form1
                     ' Node text is only the last path segment, so a node's FullPath maps onto disk
                     ' by prefixing "C:\". For example, folder "C:\MP3 Catalogs\Rock" gets text
                     ' "Rock" and FullPath "MP3 Catalogs\Rock".
-                    childnode.Text = folder.Remove(0, folder.LastIndexOf("\") + 1)
+                    childnode.Text = Path.GetFileName(folder)
                     ' Image index 1 marks a catalog folder. The middle-click handler only acts on
                     ' nodes with index 1.
                     childnode.ImageIndex = 1

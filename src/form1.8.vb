@@ -4,8 +4,6 @@ Partial Public Class form1
     Inherits System.Windows.Forms.Form
 #Region " Windows Form Designer generated code "
 
-    Protected Const FOF_ALLOWUNDO As Integer = 64
-
     ''' <summary>
     ''' Rebuilds ListView3 with one item per top-level folder of TreeView1, in the same order,
     ''' using the folder's albumart.jpg or albumart.bmp as its icon.
@@ -376,7 +374,7 @@ Partial Public Class form1
                 ' The node text is cut to the last path segment so that "C:\" & FullPath
                 ' rebuilds the disk path, e.g. root text Music and child Abbey Road give
                 ' C:\Music\Abbey Road\albumart.jpg.
-                childnode.Text = dirvalue.Remove(0, dirvalue.LastIndexOf("\") + 1)
+                childnode.Text = Path.GetFileName(dirvalue)
                 childnode.ImageIndex = 1
                 childnode.SelectedImageIndex = 2
                 Dim lv3item As ListViewItem

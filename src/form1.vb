@@ -238,4 +238,32 @@ Partial Public Class form1
     ''' </summary>
     Protected Const FOF_ALLOWUNDO As Integer = &H40
 
+    ''' <summary>
+    ''' The shell's file operation block, laid out as shell32 reads it.
+    ''' </summary>
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Unicode)> _
+    Protected Structure SHFILEOPSTRUCT
+        Public hWnd As Integer
+        Public wFunc As Integer
+        Public pFrom As String
+        Public pTo As String
+        Public fFlags As Short
+        Public fAnyOperationsAborted As Boolean
+        Public hNameMappings As IntPtr
+        Public lpszProgressTitle As String
+    End Structure
+
+    ''' <summary>
+    ''' The fields of an ID3v1 tag as read from the last 128 bytes of a file.
+    ''' </summary>
+    Private Structure TagInfo
+        Public Tag As String
+        Public Songname As String
+        Public artist As String
+        Public album As String
+        Public year As String
+        Public comment As String
+        Public genre As String
+    End Structure
+
 End Class
