@@ -1,4 +1,4 @@
-Imports System.Collections.Generic
+
 Imports System.Reflection
 Imports System.Text
 
@@ -38,6 +38,23 @@ Public MustInherit Class ProgramTest
     ''' <summary>A path on a stand-in drive, e.g. OnDrive("C", "MP3 Catalogs", "Rock").</summary>
     Protected Function OnDrive(ByVal drive As String, ByVal ParamArray parts() As String) As String
         Return Path.Combine(Root, drive, Path.Combine(parts))
+    End Function
+
+    ''' <summary>The first tree node with this text, depth first.</summary>
+    Protected Function NodeOf(ByVal text As String, Optional ByVal nodes As TreeNodeCollection = Nothing) As TreeNode
+        For Each node As TreeNode In If(nodes, Main.TreeView1.Nodes)
+            If node.Text = text Then Return node
+            Dim inner = NodeOf(text, node.Nodes)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>A drop of data onto the middle of a tree node or list item, in screen coordinates.</summary>
+    Protected Function DropAt(ByVal target As Control, ByVal bounds As Drawing.Rectangle, ByVal data As Object, Optional ByVal format As String = Nothing) As DragEventArgs
+        Dim point = target.PointToScreen(New Drawing.Point(bounds.X + bounds.Width \ 2, bounds.Y + bounds.Height \ 2))
+        Dim dataObject As New DataObject(If(format, DataFormats.Text), data)
+        Return New DragEventArgs(dataObject, 0, point.X, point.Y, DragDropEffects.All, DragDropEffects.Move)
     End Function
 
     Protected Function Run(ByVal name As String, ByVal ParamArray args() As Object) As Object
@@ -88,15 +105,22 @@ Public MustInherit Class ProgramTest
     ''' </summary>
     Public Shared Function Answering(ByVal answer As String, ByVal action As Action, Optional ByVal fill As Action(Of Form) = Nothing) As List(Of String)
         Dim seen As New List(Of String)
+        Dim handled As New HashSet(Of Form), pending As New HashSet(Of Form)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
                                    For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If Not open.Modal OrElse Not open.Visible Then Continue For
-                                       Dim text = open.GetType().GetField("msgbox_text", Members)
-                                       seen.Add(open.Text & ": " & If(text Is Nothing, "", CStr(text.GetValue(open))))
-                                       If fill IsNot Nothing Then fill(open)
-                                       Dim button = FindButton(open, answer)
-                                       If button IsNot Nothing Then button.PerformClick() Else open.Close()
+                                       If Not open.Modal OrElse Not open.Visible OrElse Not pending.Add(open) Then Continue For
+                                       If handled.Add(open) Then
+                                           Dim text = open.GetType().GetField("msgbox_text", Members)
+                                           seen.Add(open.Text & ": " & If(text Is Nothing, "", CStr(text.GetValue(open))))
+                                           If fill IsNot Nothing Then fill(open)
+                                       End If
+                                       ' Answered from the message loop, so that a window this one opens is answered too.
+                                       open.BeginInvoke(Sub()
+                                                            pending.Remove(open)
+                                                            Dim button = FindButton(open, answer)
+                                                            If button IsNot Nothing Then button.PerformClick() Else open.Close()
+                                                        End Sub)
                                    Next
                                End Sub
         timer.Start()
