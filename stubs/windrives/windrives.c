@@ -10,6 +10,10 @@
  * - statfs reports the drive named in WINCDROM (e.g. WINCDROM=D) as an ISO 9660 CD-ROM.
  * - SHFileOperation (FO_DELETE) moves the files to the recycle bin, $WINDRIVES/RECYCLER, or
  *   removes them when FOF_ALLOWUNDO is not set.
+ * - Process.Start: Mono drops the drive of "c:\windows\explorer.exe" and tries "/windows/explorer.exe";
+ *   such a path is looked up on drive C:. A document on the drives (a regular file that is not
+ *   executable) counts as runnable, and running it starts $WINOPENER with its path, as Windows
+ *   starts the program associated with the file's extension.
  */
 #define _GNU_SOURCE
 #include <ctype.h>
@@ -59,9 +63,7 @@ static const char *drive_path(const char *path, char *buf)
     ret name params { REAL(name); char b1[PATH_MAX], b2[PATH_MAX]; \
         from = drive_path(from, b1); to = drive_path(to, b2); return real_##name args; }
 
-PATH1(int, stat, (const char *path, struct stat *st), (path, st))
 PATH1(int, lstat, (const char *path, struct stat *st), (path, st))
-PATH1(int, access, (const char *path, int mode), (path, mode))
 PATH1(DIR *, opendir, (const char *path), (path))
 PATH1(int, mkdir, (const char *path, mode_t mode), (path, mode))
 PATH1(int, rmdir, (const char *path), (path))
@@ -76,6 +78,66 @@ PATH1(ssize_t, readlink, (const char *restrict path, char *restrict buf, size_t 
 PATH1(FILE *, fopen, (const char *restrict path, const char *restrict mode), (path, mode))
 PATH2(int, rename, (const char *from, const char *to), (from, to))
 PATH2(int, link, (const char *from, const char *to), (from, to))
+
+/* A path that Process.Start stripped of its drive (absolute, not there, its first part on
+ * drive C:) is looked up on drive C:; any other path goes through drive_path. */
+static const char *program_path(const char *path, char *buf)
+{
+    REAL(stat);
+    const char *root = getenv("WINDRIVES"), *mapped = drive_path(path, buf);
+    struct stat st;
+    if (mapped != path || !root || path[0] != '/' || real_stat(path, &st) == 0)
+        return mapped;
+    const char *end = strchr(path + 1, '/');
+    snprintf(buf, PATH_MAX, "%s/C/%.*s", root, (int)(end ? end - path - 1 : (int)strlen(path + 1)), path + 1);
+    if (real_stat(buf, &st) != 0)
+        return path;
+    snprintf(buf, PATH_MAX, "%s/C%s", root, path);
+    return buf;
+}
+
+/* A regular file on the drives that is not executable. */
+static int is_document(const char *path)
+{
+    REAL(stat);
+    const char *root = getenv("WINDRIVES");
+    size_t n = root ? strlen(root) : 0;
+    struct stat st;
+    return n && strncmp(path, root, n) == 0 && path[n] == '/' && real_stat(path, &st) == 0 &&
+           S_ISREG(st.st_mode) && !(st.st_mode & 0111);
+}
+
+int stat(const char *path, struct stat *st)
+{
+    REAL(stat);
+    char b1[PATH_MAX];
+    return real_stat(program_path(path, b1), st);
+}
+
+/* Mono asks access(X_OK) before it runs a file: a document answers yes. */
+int access(const char *path, int mode)
+{
+    REAL(access);
+    char b1[PATH_MAX];
+    path = program_path(path, b1);
+    if ((mode & X_OK) && is_document(path))
+        mode &= ~X_OK;
+    return real_access(path, mode);
+}
+
+/* Running a document starts the document opener with its path. */
+int execve(const char *path, char *const argv[], char *const envp[])
+{
+    REAL(execve);
+    char b1[PATH_MAX];
+    const char *opener = getenv("WINOPENER");
+    path = program_path(path, b1);
+    if (opener && is_document(path)) {
+        char *const args[] = {(char *)opener, (char *)path, NULL};
+        return real_execve(opener, args, envp);
+    }
+    return real_execve(path, argv, envp);
+}
 
 /* The drive named in WINCDROM answers as an ISO 9660 file system, which Mono calls a CD-ROM. */
 int statfs(const char *path, struct statfs *buf)
