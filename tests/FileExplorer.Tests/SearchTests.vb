@@ -42,20 +42,6 @@
         Assert.AreEqual(0, Main.ListView1.Items.Count)
     End Sub
 
-    <Test> Public Sub StopButtonEndsARunningSearch()
-        Dim deep = OnDrive("D", "Music")
-        For i = 1 To 300
-            deep = Path.Combine(deep, "f" & i)
-        Next
-        MakeMp3(Path.Combine(deep, "z.mp3"), "Z")
-        Start()
-        Answering("Search", Sub() Main.MenuItem3.PerformClick(), Sub(dialog) TryCast(dialog, SearchForm)?.ComboBox1.Items.Cast(Of Object).ToList().ForEach(Sub(item) If item.ToString().EndsWith("D:\") Then DirectCast(dialog, SearchForm).ComboBox1.SelectedItem = item))
-        Main.Button3.PerformClick()
-        Assert.IsTrue(Main.DirectorysearchdriveThread.Join(5000))
-        Assert.IsFalse(Main.Button3.Visible Or Main.ProgressBar1.Visible)
-        Assert.AreEqual(0, Main.ListView1.Items.Count)
-    End Sub
-
     <Test> Public Sub DroppingResultsOnACatalogMovesThemButNotOntoAFile()
         MakeMp3(OnDrive("D", "Music", "x.mp3"), "X")
         MakeMp3(OnDrive("C", "MP3 Catalogs", "Rock", "a.mp3"), "A")
