@@ -178,7 +178,7 @@ Public Class Emailer
                 Dim mmsgbox As MsgBoxResult
                 mmsgbox = MsgBox("Email sent successfully!")
                 If mmsgbox = MsgBoxResult.Ok Then
-                    Form.ActiveForm.Close()
+                    Application.OpenForms("Email_Form").Close()
 
                 End If
             End If

@@ -40,17 +40,9 @@
         mail.TextFrom.Text = "me@example.org"
         mail.TextSubject.Text = "Listing " & Root
         mail.TextServer.Text = "localhost"
-        Dim closing As Exception = Nothing
-        Dim seen = Answering("OK", Sub()
-                                       Try
-                                           mail.ButtonSend.PerformClick()
-                                       Catch ex As NullReferenceException
-                                           closing = ex
-                                       End Try
-                                   End Sub)
+        Dim seen = Answering("OK", Sub() mail.ButtonSend.PerformClick())
         StringAssert.Contains("Email sent successfully!", seen.Single())
-        ' Mono has no active form here, so EmailCust's Form.ActiveForm.Close() fails (README).
-        Assert.IsNotNull(closing)
+        Assert.IsTrue(mail.IsDisposed)
         Dim received = IO.File.ReadAllText(log).Substring(before)
         StringAssert.Contains("To: <friend@example.org>", received)
         StringAssert.Contains("From: <me@example.org>", received)
