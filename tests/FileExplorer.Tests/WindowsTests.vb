@@ -67,9 +67,8 @@
     <Test> Public Sub HelpShowsTheHelpFileAndExplorerStartsTheFileManager()
         Start()
         Dim stubs = Path.GetDirectoryName(Environment.GetEnvironmentVariable("WINOPENER"))
-        Dim help = OnDrive("C", "program Files", "Example Vendor", "MP3 CatalogMaker-Pro", "PDFHELP.HLP")
-        Directory.CreateDirectory(Path.GetDirectoryName(help))
-        IO.File.Copy(Path.Combine(stubs, "..", "src", "Help.txt"), help)
+        Dim install As New ProcessStartInfo(Path.Combine(stubs, "help")) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim help = Process.Start(install).StandardOutput.ReadToEnd().Trim()
         Directory.CreateDirectory(OnDrive("C", "windows"))
         IO.File.WriteAllText(OnDrive("C", "windows", "explorer.exe"), "#!/bin/sh" & vbLf & "echo explorer >> ""$WINDRIVES/opened.log""" & vbLf)
         Main.MenuItem9.PerformClick()
