@@ -169,6 +169,7 @@ Partial Public Class SearchForm
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         ' An empty entry is selected so the caller reads "" and no drive is taken.
         ComboBox1.Items.Add("")
+        ComboBox2.Items.Add("")
         ComboBox1.SelectedItem = ""
         driveselectioncancelled()
         Me.Close()

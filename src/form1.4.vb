@@ -200,8 +200,6 @@ Partial Public Class form1
     Sub directorysearchdrive(ByVal dirobject As DirectoryInfo)
         Dim dirobject2 As DirectoryInfo
         Dim dirobjects As DirectoryInfo()
-        Dim litem As ListViewItem
-        Dim pbar As ProgressBar
         Try
             dirobjects = dirobject.GetDirectories
             For Each dirobject2 In dirobjects
@@ -209,38 +207,8 @@ Partial Public Class form1
                 ' catalogued are not counted as found.
                 If dirobject2.FullName <> "C:\MP3 Catalogs" Then
                     Dim Mp3Files1 As FileInfo() = dirobject2.GetFiles("*.mp3")
-                    For Each file As FileInfo In Mp3Files1
-                        litem = New ListViewItem
-                        litem.Text = file.Name
-                        litem.SubItems.Add(file.DirectoryName)
-                        litem.SubItems.Add(file.FullName)
-                        If listbox1.Items.Contains(file.Name) And listbox1.Items.Contains(file.Length) Then
-                            litem.ForeColor = Color.Red
-                        Else
-                            litem.ForeColor = Color.Black
-                        End If
-                        ListView1.Items.Add(litem)
-                        ' When the search starts inside the catalog root, the root check above
-                        ' never matches its subfolders. Their files are removed again right after
-                        ' being added.
-                        If file.DirectoryName.StartsWith("C:\MP3 Catalogs") Then
-                            ListView1.Items.Remove(litem)
-                        End If
-                        Label2.Text = file.DirectoryName
-                    Next
-                    Label2.Visible = True
-                    ProgressBar1.Visible = True
-                    pbar = ProgressBar1
-                    pbar.Value = pbar.Value + 1
-                    If ProgressBar1.Value = 100 Then
-                        ProgressBar1.Value = 0
-                    End If
-                    ProgressBar1.Update()
-                    Label1.Text = "Found " & ListView1.Items.Count & " files"
-                    Label1.Refresh()
-                    Label1.Update()
-                    Label2.Refresh()
-                    Label2.Update()
+                    ' Controls belong to the UI thread, so this folder's results are listed there.
+                    Me.Invoke(New listfoundfilesdelegate(AddressOf listfoundfiles), New Object() {Mp3Files1})
                     directorysearchdrive(dirobject2)
                 End If
 
@@ -257,6 +225,45 @@ Partial Public Class form1
                 Exit Sub
             End If
         End Try
+    End Sub
+
+    Delegate Sub listfoundfilesdelegate(ByVal Mp3Files1 As FileInfo())
+    ' Lists one folder's MP3 files for directorysearchdrive, on the UI thread.
+    Sub listfoundfiles(ByVal Mp3Files1 As FileInfo())
+        Dim litem As ListViewItem
+        Dim pbar As ProgressBar
+        For Each file As FileInfo In Mp3Files1
+            litem = New ListViewItem
+            litem.Text = file.Name
+            litem.SubItems.Add(file.DirectoryName)
+            litem.SubItems.Add(file.FullName)
+            If listbox1.Items.Contains(file.Name) And listbox1.Items.Contains(file.Length) Then
+                litem.ForeColor = Color.Red
+            Else
+                litem.ForeColor = Color.Black
+            End If
+            ListView1.Items.Add(litem)
+            ' When the search starts inside the catalog root, directorysearchdrive's root
+            ' check never matches its subfolders. Their files are removed again right after
+            ' being added.
+            If file.DirectoryName.StartsWith("C:\MP3 Catalogs") Then
+                ListView1.Items.Remove(litem)
+            End If
+            Label2.Text = file.DirectoryName
+        Next
+        Label2.Visible = True
+        ProgressBar1.Visible = True
+        pbar = ProgressBar1
+        pbar.Value = pbar.Value + 1
+        If ProgressBar1.Value = 100 Then
+            ProgressBar1.Value = 0
+        End If
+        ProgressBar1.Update()
+        Label1.Text = "Found " & ListView1.Items.Count & " files"
+        Label1.Refresh()
+        Label1.Update()
+        Label2.Refresh()
+        Label2.Update()
     End Sub
 
     Sub direrror()
@@ -479,14 +486,18 @@ Partial Public Class form1
     Sub searchthread()
         Dim dirobject As New DirectoryInfo(currentdirectory)
         directorysearchdrive(dirobject)
+        Me.Invoke(New MethodInvoker(AddressOf searchfinished))
+        DirectorysearchdriveThread.Abort()
+
+    End Sub
+    ' Shows the end of a search, on the UI thread.
+    Sub searchfinished()
         GroupBox1.Text = "Search Results for " & currentdirectory
         GroupBox1.Refresh()
         GroupBox1.Enabled = False
         ProgressBar1.Visible = False
         Label2.Visible = False
         Button3.Visible = False
-        DirectorysearchdriveThread.Abort()
-
     End Sub
 
     Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick

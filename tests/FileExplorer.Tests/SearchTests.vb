@@ -4,29 +4,57 @@
 
     ''' <summary>Runs MenuItem3 with the drive dialog set to the drive listed as entry, and waits for the worker.</summary>
     Private Function Search(ByVal entry As String, Optional ByVal button As String = "Search") As List(Of String)
-        Dim seen = Answering(button, Sub() Main.MenuItem3.PerformClick(), Sub(dialog)
-                                                                             Dim drives = TryCast(dialog, SearchForm)
-                                                                             If drives IsNot Nothing Then drives.ComboBox1.SelectedItem = entry
-                                                                         End Sub)
-        If Main.DirectorysearchdriveThread IsNot Nothing Then Main.DirectorysearchdriveThread.Join(20000)
-        Application.DoEvents()
+        Dim seen = StartSearch(entry, button)
+        WaitForSearch()
         Return seen
     End Function
+
+    Private Function StartSearch(ByVal entry As String, Optional ByVal button As String = "Search") As List(Of String)
+        Return Answering(button, Sub() Main.MenuItem3.PerformClick(), Sub(dialog)
+                                                                          Dim drives = TryCast(dialog, SearchForm)
+                                                                          If drives IsNot Nothing Then drives.ComboBox1.SelectedItem = entry
+                                                                      End Sub)
+    End Function
+
+    ''' <summary>Lets the program run until the worker thread has ended: it lists what it finds through the message loop.</summary>
+    Private Sub WaitForSearch()
+        For i = 1 To 2000
+            If Main.DirectorysearchdriveThread Is Nothing OrElse Main.DirectorysearchdriveThread.Join(10) Then Exit For
+            Application.DoEvents()
+        Next
+        Application.DoEvents()
+    End Sub
 
     Private Function Found() As String()
         Return Main.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t).ToArray()
     End Function
 
+    ''' <summary>Files in folders nested below D:\Music, e.g. Music\A3\B7\t2.mp3, made small.</summary>
+    Private Function ManyMp3(ByVal folders As Integer, ByVal perFolder As Integer) As String()
+        Dim names As New List(Of String)
+        For folder = 1 To folders
+            For track = 1 To perFolder
+                Dim name = "t" & folder & "-" & track & ".mp3"
+                MakeMp3(OnDrive("D", "Music", "A" & folder Mod 10, "B" & folder, name), audio:=5)
+                names.Add(name)
+            Next
+        Next
+        Return names.ToArray()
+    End Function
+
     <Test> Public Sub SearchListsEveryMp3OnTheDriveAndMarksCataloguedOnesRed()
-        MakeMp3(OnDrive("D", "Music", "x.mp3"), "X")
+        Dim many = ManyMp3(100, 3)
+        MakeMp3(OnDrive("D", "x.mp3"), "X")
         MakeMp3(OnDrive("D", "Music", "Live", "y.mp3"), "Y")
         MakeMp3(OnDrive("C", "MP3 Catalogs", "Rock", "a.mp3"), "A")
         Start()
         Search("Local Disk D:\")
-        Assert.AreEqual({"x.mp3", "y.mp3"}, Found())
+        Assert.AreEqual(many.Concat({"x.mp3", "y.mp3"}).OrderBy(Function(t) t).ToArray(), Found())
         Dim y = Main.ListView1.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "y.mp3")
         Assert.AreEqual(OnDrive("D", "Music", "Live", "y.mp3"), y.SubItems(2).Text.Replace("D:\", "D"))
-        Assert.AreEqual("Found 2 files", Main.Label1.Text)
+        Assert.AreEqual("Found 302 files", Main.Label1.Text)
+        Assert.AreEqual("Search Results for D:\", Main.GroupBox1.Text)
+        Assert.IsFalse(Main.Button3.Visible)
         Assert.AreEqual(Drawing.Color.Black, y.ForeColor)
 
         Search("Local Disk C:\")
@@ -34,12 +62,35 @@
         Assert.AreEqual(Drawing.Color.Red, Main.ListView1.Items(0).ForeColor)
     End Sub
 
-    <Test> Public Sub CancelInTheDriveDialogSearchesNothing()
-        MakeMp3(OnDrive("D", "Music", "x.mp3"), "X")
+    <Test> Public Sub CancelInTheDriveDialogSearchesNothingAndALaterSearchStillListsTheRoot()
+        MakeMp3(OnDrive("D", "x.mp3"), "X")
         Start()
         Search("Local Disk D:\", "Cancel")
         Assert.IsNull(Main.DirectorysearchdriveThread)
         Assert.AreEqual(0, Main.ListView1.Items.Count)
+        Search("Local Disk D:\")
+        Assert.AreEqual({"x.mp3"}, Found())
+    End Sub
+
+    <Test> Public Sub StopEndsTheSearchAndKeepsWhatWasFound()
+        ManyMp3(300, 10)
+        Start()
+        ' Stop is clicked from the message loop that the worker's results come through, as a person's click is.
+        Dim clicker As New Timer With {.Interval = 20}
+        AddHandler clicker.Tick, Sub()
+                                     If Main.ListView1.Items.Count = 0 Then Exit Sub
+                                     clicker.Stop()
+                                     Main.Button3.PerformClick()
+                                 End Sub
+        clicker.Start()
+        StartSearch("Local Disk D:\")
+        WaitForSearch()
+        Assert.IsFalse(Main.DirectorysearchdriveThread.IsAlive)
+        Dim kept = Main.ListView1.Items.Count
+        Assert.That(kept, [Is].InRange(1, 2999))
+        Assert.IsFalse(Main.Button3.Visible)
+        Application.DoEvents()
+        Assert.AreEqual(kept, Main.ListView1.Items.Count)
     End Sub
 
     <Test> Public Sub DroppingResultsOnACatalogMovesThemButNotOntoAFile()
