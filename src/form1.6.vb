@@ -567,7 +567,9 @@ Partial Public Class form1
         checkdir()        ' make certain directory structure exists
         TreeView1.Nodes.Add("MP3 Catalogs")
         populatetreeview("C:\MP3 Catalogs", TreeView1.TopNode)
-
+        ' Windows selects the first node when a shown tree next takes focus; a hidden one (album
+        ' view) keeps no usable selection.
+        If TreeView1.Visible Then TreeView1.SelectedNode = TreeView1.TopNode
         TreeView1.TopNode.Expand()
 
         TreeView1.Update()

@@ -166,9 +166,9 @@ Public Class Emailer
             SmtpMail.Send(myMail)
         Catch ex As Exception
             numErrors = False
-            strerror = ex.InnerException.InnerException.Message
+            strerror = ex.GetBaseException().Message
             MsgBox(strerror)
-            Form.ActiveForm.Close()
+            Application.OpenForms("Email_Form").Close()
             FileClose(1)
         Finally
             myMail = Nothing

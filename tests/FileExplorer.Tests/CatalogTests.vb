@@ -94,6 +94,16 @@
         Assert.IsTrue(Directory.Exists(OnDrive("C", "MP3 Catalogs", "Rock")))
     End Sub
 
+    <Test> Public Sub NewCatalogRightAfterADeleteGoesUnderTheRoot()
+        Catalogs("Old")
+        Start()
+        Main.TreeView1.SelectedNode = NodeOf("Old")
+        Answering("OK", Sub() Main.MenuItem4.PerformClick())
+        Answering("OK", Sub() Main.MenuItem2.PerformClick(), Sub(dialog) If TypeOf dialog Is catalognameform Then DirectCast(dialog, catalognameform).TextBox1.Text = "Pop")
+        Assert.AreEqual({"Pop"}, Directory.GetDirectories(Catalogs()).Select(AddressOf Path.GetFileName).ToArray())
+        Assert.AreEqual({"Pop"}, Children(Main.TreeView1.Nodes(0)))
+    End Sub
+
     <Test> Public Sub RefreshShowsWhatChangedOnDisk()
         Start()
         MakeMp3(OnDrive("C", "MP3 Catalogs", "Late", "new.mp3"), "New")

@@ -48,4 +48,21 @@
         Assert.IsTrue(Main.ToolBar1.Visible And Main.MenuItem6.Checked)
         Assert.AreEqual(top, Main.TreeView1.Top)
     End Sub
+
+    <Test> Public Sub ResizingKeepsTheLowerPanelsUnderTheListAndInsideTheForm()
+        Start()
+        Dim gap As Integer? = Nothing
+        For Each size In {New Drawing.Size(1080, 640), New Drawing.Size(800, 450), New Drawing.Size(1000, 600)}
+            Main.Size = size
+            Application.DoEvents()
+            If gap Is Nothing Then gap = Main.GroupBox1.Top - Main.ListView1.Bottom
+            Assert.That(gap, [Is].AtLeast(0))
+            For Each panel As Control In {Main.GroupBox1, Main.TabControl1}
+                Assert.AreEqual(gap, panel.Top - Main.ListView1.Bottom)
+                Assert.LessOrEqual(panel.Bottom, Main.StatusBar1.Top)
+            Next
+            Assert.AreEqual(Main.ListView1.Right, Main.TabControl1.Right)
+            Assert.LessOrEqual(Main.TabControl1.Right, Main.ClientSize.Width)
+        Next
+    End Sub
 End Class

@@ -50,6 +50,19 @@
         StringAssert.Contains("a.mp3" & vbTab & "(128 Kbps)", received)
     End Sub
 
+    <Test> Public Sub EmailToAServerThatCannotBeFoundShowsTheErrorAndClosesTheForm()
+        Catalogued()
+        Main.MenuItem15.PerformClick()
+        Dim mail = Application.OpenForms.OfType(Of Email_Form)().Single()
+        mail.TextTo.Text = "friend@example.org"
+        mail.TextFrom.Text = "me@example.org"
+        mail.TextServer.Text = "nosuchhost.invalid"
+        Dim seen = Answering("OK", Sub() mail.ButtonSend.PerformClick())
+        Assert.That(seen.Single(), Does.Not.Contain("Email sent successfully!").And.Not.EndWith(": "))
+        Assert.IsTrue(mail.IsDisposed)
+        Assert.IsTrue(Main.Visible)
+    End Sub
+
     <Test> Public Sub PlayingATrackOpensItFromSearchResultsAndCatalogs()
         Catalogued()
         Dim track = OnDrive("C", "MP3 Catalogs", "Rock", "a.mp3")
