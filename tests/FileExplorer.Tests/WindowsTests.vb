@@ -58,7 +58,7 @@
         mail.TextFrom.Text = "me@example.org"
         mail.TextServer.Text = "nosuchhost.invalid"
         Dim seen = Answering("OK", Sub() mail.ButtonSend.PerformClick())
-        Assert.That(seen.Single(), Does.Not.Contain("Email sent successfully!").And.Not.EndWith(": "))
+        StringAssert.Contains("nosuchhost.invalid", seen.Single())
         Assert.IsTrue(mail.IsDisposed)
         Assert.IsTrue(Main.Visible)
     End Sub
