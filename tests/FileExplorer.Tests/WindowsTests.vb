@@ -30,16 +30,22 @@
         Assert.AreEqual({OnDrive("C", "MP3 Catalogs", "mp3list.txt"), OnDrive("C", "MP3 Catalogs", "mp3list.txt")}, Opened(2))
     End Sub
 
-    <Test> Public Sub EmailSendsTheListingToTheSmtpServer()
-        Catalogued()
-        Dim log = Environment.GetEnvironmentVariable("SMTP_LOG")
-        Dim before = If(IO.File.Exists(log), IO.File.ReadAllText(log).Length, 0)
+    ''' <summary>Opens the e-mail form through MenuItem15, filled in for friend@example.org from me@example.org through server.</summary>
+    Private Function MailForm(ByVal server As String) As Email_Form
         Main.MenuItem15.PerformClick()
         Dim mail = Application.OpenForms.OfType(Of Email_Form)().Single()
         mail.TextTo.Text = "friend@example.org"
         mail.TextFrom.Text = "me@example.org"
+        mail.TextServer.Text = server
+        Return mail
+    End Function
+
+    <Test> Public Sub EmailSendsTheListingToTheSmtpServer()
+        Catalogued()
+        Dim log = Environment.GetEnvironmentVariable("SMTP_LOG")
+        Dim before = If(IO.File.Exists(log), IO.File.ReadAllText(log).Length, 0)
+        Dim mail = MailForm("localhost")
         mail.TextSubject.Text = "Listing " & Root
-        mail.TextServer.Text = "localhost"
         Dim seen = Answering("OK", Sub() mail.ButtonSend.PerformClick())
         StringAssert.Contains("Email sent successfully!", seen.Single())
         Assert.IsTrue(mail.IsDisposed)
@@ -52,11 +58,7 @@
 
     <Test> Public Sub EmailToAServerThatCannotBeFoundShowsTheErrorAndClosesTheForm()
         Catalogued()
-        Main.MenuItem15.PerformClick()
-        Dim mail = Application.OpenForms.OfType(Of Email_Form)().Single()
-        mail.TextTo.Text = "friend@example.org"
-        mail.TextFrom.Text = "me@example.org"
-        mail.TextServer.Text = "nosuchhost.invalid"
+        Dim mail = MailForm("nosuchhost.invalid")
         Dim seen = Answering("OK", Sub() mail.ButtonSend.PerformClick())
         StringAssert.Contains("nosuchhost.invalid", seen.Single())
         Assert.IsTrue(mail.IsDisposed)
