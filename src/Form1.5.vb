@@ -52,7 +52,10 @@ Partial Public Class form1
 
         'did we find the tag?
         If CurrentTag.Tag <> "TAG" Then
-
+            ' Without a tag the fields stay blank; only the duration is worked out.
+            fileinput.Close()
+            Me.ComboBox1.Text = "Unknown"
+            GoTo duration
         End If
 
         'populate tag with other data
@@ -74,8 +77,9 @@ Partial Public Class form1
         fileinput.Position = FileLen(filename) - 31
         CurrentTag.comment = New String(binaryinput.ReadChars(30))
 
+        ' The genre is a number, so its byte is read as it is and not decoded as text.
         fileinput.Position = FileLen(filename) - 1
-        CurrentTag.genre = New String(binaryinput.ReadChars(1))
+        CurrentTag.genre = ChrW(binaryinput.ReadByte())
 
         fileinput.Close()
 
@@ -90,20 +94,21 @@ Partial Public Class form1
         Me.TextYear.Text = CurrentTag.year.TrimEnd()
 
         Me.TextComments.Text = CurrentTag.comment.TrimEnd()
-        If CurrentTag.genre <> "" Then
+        If AscW(CurrentTag.genre) < Me.ComboBox1.Items.Count Then
             ' The genre byte is used directly as a list index, so ComboBox1 items must be in
-            ' genre-number order.
-            Me.ComboBox1.SelectedItem = Me.ComboBox1.Items(Asc(CurrentTag.genre))
+            ' genre-number order. Numbers past the list, such as 255 for none, show "Unknown".
+            Me.ComboBox1.SelectedItem = Me.ComboBox1.Items(AscW(CurrentTag.genre))
         Else
             Me.ComboBox1.Text = "Unknown"
         End If
 
+duration:
         If Lblbitrate.Text <> "" Then
             Dim l As Integer
             Dim nx2 As Integer
-            Dim kb As Integer
+            Dim kb As Long
             Dim time As Double
-            ' kb holds bits in an Integer, so a file over 268,435,455 bytes overflows it.
+            ' kb holds bits in a Long, so files over 268,435,455 bytes fit too.
             kb = FileLen(filename) * 8
 
             ' Bitrate is in kbit/s: 4,000,000 bytes at 128 gives 32,000,000 / 128,000 = 250 s,

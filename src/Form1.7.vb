@@ -204,8 +204,9 @@ Partial Public Class form1
 
         FileInput.Position = FileLen(filename) - 1
         ' The stored genre number is the combo box position, so the item order decides which
-        ' number each genre gets. CByte accepts only 0 to 255.
+        ' number each genre gets. With no genre selected 255, ID3v1's "none", is stored.
         outputgenre = outputgenre + CStr(ComboBox1.SelectedIndex)
+        If ComboBox1.SelectedIndex = -1 Then outputgenre = "255"
         agenre(0) = CByte(outputgenre)
         FileInput.Write(agenre, 0, 1)
 
@@ -237,6 +238,7 @@ Partial Public Class form1
 
         fileinput.Position = FileLen(filename) - 1
         output = output + CStr(ComboBox1.SelectedIndex)
+        If ComboBox1.SelectedIndex = -1 Then output = "255"
         agenre(0) = CByte(output)
         fileinput.Write(agenre, 0, 1)
         fileinput.Close()
@@ -445,8 +447,9 @@ Partial Public Class form1
             If dresult = MsgBoxResult.Cancel Then Exit Sub
             For Each litem In ListView2.SelectedItems
                 ' Each pass recycles the first selected item's path from column 4 and removes
-                ' that row, so the selection shrinks by one each time.
-                SafeDelete(New String(0) {ListView2.SelectedItems.Item(0).SubItems(4).Text})
+                ' that row, so the selection shrinks by one each time. A file the shell could not
+                ' recycle stays listed and ends the passes.
+                If SafeDelete(New String(0) {ListView2.SelectedItems.Item(0).SubItems(4).Text}) <> 0 Then Exit For
                 ListView2.Items.RemoveAt(ListView2.SelectedItems.Item(0).Index)
             Next
         Catch
@@ -591,6 +594,7 @@ Partial Public Class form1
         filepath = e.Data.GetData(DataFormats.Text).ToString
         Path = New System.IO.FileInfo(filepath)
         treeview1.SelectedNode = CType(sender, TreeView).GetNodeAt(Point)
+        If treeview1.SelectedNode Is Nothing Then Exit Sub
         If treeview1.SelectedNode.ImageIndex <> 1 Then
             MsgBox("Action not allowed. You must drag files to a folder.", MsgBoxStyle.Exclamation, "Copy error")
             treeview1.Refresh()
@@ -598,8 +602,11 @@ Partial Public Class form1
             Exit Sub
         End If
         ' When getcdromstate returns True the file is copied and the source stays; otherwise
-        ' it is moved. Both calls throw if a file of that name already exists in the target
-        ' folder.
+        ' it is moved. A file of that name already in the target folder stops the drop.
+        If System.IO.File.Exists("C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString) Then
+            MsgBox("A file of this name already exists in this folder.", MsgBoxStyle.Exclamation, "Copy error")
+            Exit Sub
+        End If
         If getcdromstate() = True Then
             Windows.Forms.Cursor.Current = Cursors.WaitCursor
             System.IO.File.Copy(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString)
@@ -637,6 +644,7 @@ Partial Public Class form1
         TextBox1.Text = filepath
         Dim Path As System.IO.FileInfo
         Path = New System.IO.FileInfo(filepath)
+        If CType(sender, TreeView).GetNodeAt(Point) Is Nothing Then tv1drag = False : Exit Sub
         treeview1.SelectedNode = GetNode(CType(sender, TreeView).GetNodeAt(Point).Text, treeview1.Nodes)
         treeview1.SelectedNode.EnsureVisible()
         If treeview1.SelectedNode.ImageIndex = 1 Then
@@ -654,6 +662,12 @@ Partial Public Class form1
 
         Else : If listview2.SelectedItems.Item(0).Text = Path.Name Then
 
+                ' Another file of this name in the target folder stops the drop.
+                If System.IO.File.Exists("C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString) And filepath <> "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString Then
+                    MsgBox("A file of this name already exists in this folder.", MsgBoxStyle.Exclamation, "Copy error")
+                    tv1drag = False
+                    Exit Sub
+                End If
                 System.IO.File.Move(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString)
 
                 ' A drop onto the folder the file already lives in leaves the list and tree
@@ -678,23 +692,23 @@ Partial Public Class form1
     End Sub
 
     ''' <summary>
-    ''' expandednodeslist records expanded folders, and the top node is never recorded. Entries
-    ''' are taken from the selected node.
+    ''' expandednodeslist records expanded folders, and the root node is never recorded. Entries
+    ''' are taken from the node that was expanded or collapsed.
     ''' </summary>
     Private Sub TreeView1_AfterExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterExpand
 
 
-        If treeview1.SelectedNode Is treeview1.TopNode Then Exit Sub
-        If treeview1.SelectedNode Is Nothing Then Exit Sub
-        expandednode = GetNode(treeview1.SelectedNode.Text, treeview1.Nodes)
+        If e.Node Is treeview1.Nodes(0) Then Exit Sub
+        If e.Node Is Nothing Then Exit Sub
+        expandednode = GetNode(e.Node.Text, treeview1.Nodes)
         expandednodeslist.Items.Add(expandednode)
     End Sub
 
     Private Sub TreeView1_AfterCollapse(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterCollapse
-        If treeview1.SelectedNode Is treeview1.TopNode Then Exit Sub
+        If e.Node Is treeview1.Nodes(0) Then Exit Sub
 
-        If treeview1.SelectedNode Is Nothing Then Exit Sub
-        expandednode = GetNode(treeview1.SelectedNode.Text, treeview1.Nodes)
+        If e.Node Is Nothing Then Exit Sub
+        expandednode = GetNode(e.Node.Text, treeview1.Nodes)
         expandednodeslist.Items.Remove(expandednode)
     End Sub
 

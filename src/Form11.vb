@@ -45,6 +45,9 @@ Partial Public Class form1
                     ' the decoding below.
                     Exit For
                 End If
+                ' Not a header: the two bytes read after the 255 are tested again from the next
+                ' pass, so a sync byte among them is not missed and loopint keeps the position.
+                binaryinput.BaseStream.Position -= 2
             End If
         Next
         'VERSION AND LAYER

@@ -22,6 +22,7 @@ Module MenuModule1
         If selecteditem IsNot Nothing AndAlso selecteditem.Length >= 3 Then
             selecteddrive = selecteditem.Remove(0, selecteditem.Length - 3)
         End If
+        selectdrive.Dispose()
     End Sub
 
     Public Function chosendrive() As String 'Sends chosen drive back to files
@@ -31,6 +32,7 @@ Module MenuModule1
         Dim newcatalogname As New catalognameform
         newcatalogname.ShowDialog()
         catalogname = newcatalogname.TextBox1.Text
+        newcatalogname.Dispose()
 
     End Sub
     Public Function getcatalogname() 'Sends catalog name back to files

@@ -80,7 +80,7 @@ Partial Public Class SearchForm
 
                 ComboBox1.Items.Add((ComboBox3.Items(i) & " ") & ComboBox2.Items(i))
                 If ComboBox2.Items(i) = "Unknown" Then
-                    ComboBox1.Items.RemoveAt(i)
+                    ComboBox1.Items.RemoveAt(ComboBox1.Items.Count - 1)
                 End If
             Next
             System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -150,7 +150,7 @@ Partial Public Class SearchForm
                 ' characters, so the root must stay last.
                 ComboBox1.Items.Add((ComboBox2.Items(i) & " ") & ComboBox3.Items(i))
                 If ComboBox2.Items(i) = "Unknown" Then
-                    ComboBox1.Items.RemoveAt(i)
+                    ComboBox1.Items.RemoveAt(ComboBox1.Items.Count - 1)
                 End If
             Next
             System.Windows.Forms.Cursor.Current = Cursors.Default

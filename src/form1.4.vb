@@ -213,9 +213,9 @@ Partial Public Class form1
                 End If
 
             Next
-        Catch ex As System.IO.IOException
+        Catch ex As Exception When TypeOf ex Is System.IO.IOException Or TypeOf ex Is UnauthorizedAccessException
             ' On OK the same folder is scanned again from the start. On Cancel the error flag is
-            ' set and this level returns.
+            ' set and this level returns. A folder the user may not read is such an error too.
             Dim diderror1 As MsgBoxResult
             diderror1 = MsgBox("Directory error. Please be certain the drive you have chosen contains the appropriate media", Microsoft.VisualBasic.MsgBoxStyle.OkCancel, "Directory Error")
             If diderror1 = Microsoft.VisualBasic.MsgBoxResult.Ok Then
@@ -392,8 +392,8 @@ Partial Public Class form1
                 Exit Sub
             End If
             ' Folders directly under the root go through Directory.Delete, which throws for a
-            ' non-empty folder. The exception lands in the empty Catch and the node stays. Deeper
-            ' items are passed to SafeDelete.
+            ' non-empty folder. The user is told and the node stays. Deeper items are passed to
+            ' SafeDelete.
             If TreeView1.SelectedNode.Parent.Text.StartsWith("MP3 Catalogs") Then
                 Directory.Delete(filename)
                 TreeView1.SelectedNode.Remove()
@@ -407,6 +407,8 @@ Partial Public Class form1
                 TreeView1.Refresh()
                 TreeView1.Update()
             End If
+        Catch ex As IOException
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Delete Error")
         Catch ex As Exception
         Finally
         End Try
@@ -426,7 +428,7 @@ Partial Public Class form1
             pt.X = .X
         End With
         If organizemode = True Then
-            If TreeView1.SelectedNode Is TreeView1.TopNode Then
+            If TreeView1.SelectedNode Is TreeView1.Nodes(0) Then
                 TreeView1.TopNode.Expand()
             End If
         End If
@@ -462,7 +464,7 @@ Partial Public Class form1
                     MenuItem22.Enabled = True
                 End If
                 ' The root node allows neither MenuItem33, delete, nor MenuItem22.
-                If TreeView1.SelectedNode Is TreeView1.TopNode Then
+                If TreeView1.SelectedNode Is TreeView1.Nodes(0) Then
                     MenuItem33.Enabled = False
                     MenuItem4.Enabled = False
                     MenuItem22.Enabled = False
@@ -591,8 +593,9 @@ Partial Public Class form1
 
         ' The node is re-selected from the stored mouse-down point.
         TreeView1.SelectedNode = TreeView1.GetNodeAt(pt)
+        If TreeView1.SelectedNode Is Nothing Then Exit Sub
         ' The root node has no file to read.
-        If TreeView1.SelectedNode Is TreeView1.TopNode Then
+        If TreeView1.SelectedNode Is TreeView1.Nodes(0) Then
             Exit Sub
         End If
 

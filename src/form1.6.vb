@@ -233,8 +233,8 @@ Partial Public Class form1
             donepopulating = False
         End If
 
-        ' Any exception in here, such as no ListView3 item at lv3x, lv3y, returns at once. That
-        ' leaves tv1drag, lv3drag and copyexplorerfile unchanged and the listing not refreshed.
+        ' Any exception in here, such as no ListView3 item at lv3x, lv3y, returns at once with
+        ' the drag flags reset and the listing not refreshed.
         Try
 
 
@@ -250,6 +250,9 @@ Partial Public Class form1
             End If
 
         Catch
+            tv1drag = False
+            lv3drag = False
+            copyexplorerfile = True
             Exit Sub
         End Try
 
@@ -362,10 +365,11 @@ Partial Public Class form1
                 Exit Sub
             End If
             ' Each pass recycles and removes the first selected item, whose column 2 holds the
-            ' full path. Any error from here on is swallowed by the empty Catch.
+            ' full path. A file the shell could not recycle stays listed and ends the passes. Any
+            ' error from here on is swallowed by the empty Catch.
             For Each OneSelectedItem In ListView1.SelectedItems
 
-                SafeDelete(ListView1.SelectedItems(0).SubItems(2).Text)
+                If SafeDelete(ListView1.SelectedItems(0).SubItems(2).Text) <> 0 Then Exit For
                 ListView1.Items.RemoveAt(ListView1.SelectedItems(0).Index)
                 ListView1.Refresh()
                 ListView1.Update()
@@ -612,11 +616,6 @@ Partial Public Class form1
             Exit Sub
         End If
 
-        ' BeginEdit works only while LabelEdit is True, so editing is switched on here and back
-        ' off in AfterLabelEdit.
-        TreeView1.LabelEdit = True
-        ListView3.LabelEdit = True
-
         If TreeView1.SelectedNode Is Nothing Then
             Exit Sub
         End If
@@ -630,6 +629,10 @@ Partial Public Class form1
             Exit Sub
         End If
 
+        ' BeginEdit works only while LabelEdit is True, so editing is switched on here and back
+        ' off in AfterLabelEdit.
+        TreeView1.LabelEdit = True
+        ListView3.LabelEdit = True
         TreeView1.SelectedNode.BeginEdit()
         If albumview = DONE Then
             ListView3.SelectedItems(0).BeginEdit()
@@ -644,10 +647,12 @@ Partial Public Class form1
 
         Const DONE As Boolean = True
         ' e.Label is Nothing when the edit ends without a change, which leaves just the root
-        ' folder plus a backslash here.
+        ' folder plus a backslash here; the edit then ends with nothing renamed.
         afternodename = "C:\MP3 Catalogs\" & e.Label
-        If afternodename = "MP3 Catalogs" Or afternodename = "C:\MP3 Catalogs" Then
+        If afternodename = "MP3 Catalogs" Or afternodename = "C:\MP3 Catalogs\" Then
             e.CancelEdit = True
+            TreeView1.LabelEdit = False
+            ListView3.LabelEdit = False
             Exit Sub
         End If
 
@@ -794,19 +799,19 @@ Partial Public Class form1
                     PictureBox1.SizeMode = PictureBoxSizeMode.StretchImage
 
                     If thumbinfo.Exists = True Then
-                        ' Image.FromFile keeps the file open while the image is in use, so an
-                        ' album art file shown here stays locked.
-                        PictureBox1.Image = Image.FromFile(thumbinfo.FullName())
+                        ' The image is made from the file's bytes, so the album art file is not
+                        ' kept open and locked while it is shown.
+                        PictureBox1.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(thumbinfo.FullName())))
                     End If
 
                     ' When both files exist, the .jpg is loaded last and is the one shown.
                     If thumbinfob.Exists = True Then
-                        PictureBox1.Image = Image.FromFile(thumbinfob.FullName())
+                        PictureBox1.Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(thumbinfob.FullName())))
                     End If
 
-                    ' The tag fields come from the first track in ListView2, which must hold at
-                    ' least one item.
-                    filename = ListView2.Items(0).SubItems(4).Text
+                    ' The tag fields come from the first track in ListView2; with none they are
+                    ' blank.
+                    If ListView2.Items.Count > 0 Then filename = ListView2.Items(0).SubItems(4).Text Else filename = ""
                     readheader()
                     mediapanelalbum.Text = TextAlbum.Text
                     mediapanelartist.Text = TextArtist.Text

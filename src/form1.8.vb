@@ -16,32 +16,32 @@ Partial Public Class form1
         Dim dirvalue As String
         Dim parentnode As TreeNode
         Dim lv3item As ListViewItem
-        'loop through the top node of the file view, and add the directories to the listview
-        For Each parentnode In TreeView1.TopNode.Nodes
+        'loop through the root node of the file view, and add the directories to the listview
+        For Each parentnode In TreeView1.Nodes(0).Nodes
             ' x advances with the loop, so Item(x) is parentnode, and ListView3.Items(x) is
             ' the item just added because ListView3 was cleared above.
-            dirvalue = TreeView1.TopNode.Nodes.Item(x).Text
+            dirvalue = TreeView1.Nodes(0).Nodes.Item(x).Text
             lv3item = New ListViewItem()
             Dim album As Image
             Dim bmp As Image
-            If File.Exists("C:\" & TreeView1.TopNode.Nodes.Item(x).FullPath & "\albumart.jpg") Then
-                album = Image.FromFile("C:\" & TreeView1.TopNode.Nodes.Item(x).FullPath & "\albumart.jpg", True)
+            If File.Exists("C:\" & TreeView1.Nodes(0).Nodes.Item(x).FullPath & "\albumart.jpg") Then
+                album = Image.FromStream(New MemoryStream(File.ReadAllBytes("C:\" & TreeView1.Nodes(0).Nodes.Item(x).FullPath & "\albumart.jpg")), True)
                 ImageList3.Images.Add(album)
             End If
-            If File.Exists("C:\" & TreeView1.TopNode.Nodes.Item(x).FullPath & "\albumart.bmp") Then
-                bmp = Image.FromFile("C:\" & TreeView1.TopNode.Nodes.Item(x).FullPath & "\albumart.bmp", True)
+            If File.Exists("C:\" & TreeView1.Nodes(0).Nodes.Item(x).FullPath & "\albumart.bmp") Then
+                bmp = Image.FromStream(New MemoryStream(File.ReadAllBytes("C:\" & TreeView1.Nodes(0).Nodes.Item(x).FullPath & "\albumart.bmp")), True)
                 ImageList3.Images.Add(bmp)
             End If
             lv3item.Text = dirvalue
             ListView3.Items.Add(lv3item)
 
-            If ImageList3.Images.Count > 0 And File.Exists("C:\" & TreeView1.TopNode.Nodes.Item(x).FullPath & "\albumart.jpg") Then
+            If ImageList3.Images.Count > 0 And File.Exists("C:\" & TreeView1.Nodes(0).Nodes.Item(x).FullPath & "\albumart.jpg") Then
                 ListView3.Items(x).ImageIndex = ImageList3.Images.Count - 1
             End If
 
             ' This runs after the jpg check, so when both files exist the item shows the bmp,
             ' the last image added.
-            If ImageList3.Images.Count > 0 And File.Exists("C:\" & TreeView1.TopNode.Nodes.Item(x).FullPath & "\albumart.bmp") Then
+            If ImageList3.Images.Count > 0 And File.Exists("C:\" & TreeView1.Nodes(0).Nodes.Item(x).FullPath & "\albumart.bmp") Then
                 ListView3.Items(x).ImageIndex = ImageList3.Images.Count - 1
             End If
 
@@ -106,8 +106,9 @@ Partial Public Class form1
     End Sub
 
     Private Sub ListView3_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ListView3.DragDrop
+        ' The drag data is read as text holding a full file path; a drop without text moves nothing.
+        If Not e.Data.GetDataPresent(DataFormats.Text) Then Exit Sub
         lv3drag = True
-        ' The drag data is read as text holding a full file path.
         lv3filetocopy = e.Data.GetData(DataFormats.Text).ToString 'specify the type of object being dragged into the listview
         Me.lv3x = ListView3.PointToClient(New Point(e.X, e.Y)).X 'when dragging to the listview get the x and y coordinates and translate them into a point
         Me.lv3y = ListView3.PointToClient(New Point(e.X, e.Y)).Y
@@ -120,14 +121,19 @@ Partial Public Class form1
         TreeView1.SelectedNode = Me.GetNode(dropitem.Text, Me.TreeView1.Nodes)
         TextBox1.Text = CStr(TreeView1.SelectedNode.Index)
 
+        ' Another file of this name in the album stops the drop.
+        If File.Exists("C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name.ToString) And lv3filetocopy <> "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name.ToString Then
+            MsgBox("A file of this name already exists in this folder.", MsgBoxStyle.Exclamation, "Copy error")
+            Exit Sub
+        End If
         ' The move happens before the path comparison, so the list and tree updates below run
         ' only when the file really changed folder.
         System.IO.File.Move(lv3filetocopy, "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name.ToString)
         If lv3filetocopy <> "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name.ToString Then
 
-            ' The dragged file is taken to be the selected row in ListView2. That row is
-            ' removed because the file no longer lives in the shown folder.
-            ListView2.Items.RemoveAt(ListView2.SelectedItems(0).Index)
+            ' The selected row in ListView2, when it holds the dragged file, is removed because
+            ' the file no longer lives in the shown folder.
+            If ListView2.SelectedItems.Count > 0 AndAlso ListView2.SelectedItems(0).SubItems(4).Text = lv3filetocopy Then ListView2.Items.RemoveAt(ListView2.SelectedItems(0).Index)
             Dim newNode As New TreeNode(movefile.Name)
             ' Image index 3 is the file icon, the same one populateprint gives mp3 nodes;
             ' folders use 1 and 2.
@@ -212,20 +218,21 @@ Partial Public Class form1
             ' The jpg is checked first, so when both files exist one click deletes only the
             ' jpg and a second click removes the bmp.
             If albumart.Exists Then
-                'delete the jpg albumart file
-                Me.ImageList3.Images.RemoveAt(Me.ListView3.SelectedItems(0).ImageIndex)
+                'delete the jpg albumart file; only the album view shows its image
+                If albumview = vw4 Then Me.ImageList3.Images.RemoveAt(Me.ListView3.SelectedItems(0).ImageIndex)
                 If HasExclusiveAccess("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg") Then
                     Me.SafeDelete("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg")
                 End If
             Else
                 If bmpart.Exists Then
                     'delete the bmp albumart file
-                    Me.ImageList3.Images.RemoveAt(Me.ListView3.SelectedItems(0).ImageIndex)
+                    If albumview = vw4 Then Me.ImageList3.Images.RemoveAt(Me.ListView3.SelectedItems(0).ImageIndex)
                     If HasExclusiveAccess("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp") Then
                         Me.SafeDelete("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp")
                     End If
                 Else
                     MsgBox("This item does not contain Album Art. Choose Add Album Art to create a new image", 0, "No Album Art")
+                    Exit Sub
                 End If
             End If
         Catch ex As Exception
@@ -382,11 +389,11 @@ Partial Public Class form1
                 Dim album As Image
                 Dim bmp As Image
                 If File.Exists("C:\" & childnode.FullPath & "\albumart.jpg") Then
-                    album = Image.FromFile("C:\" & childnode.FullPath & "\albumart.jpg", True)
+                    album = Image.FromStream(New MemoryStream(File.ReadAllBytes("C:\" & childnode.FullPath & "\albumart.jpg")), True)
                     ImageList3.Images.Add(album)
                 End If
                 If File.Exists("C:\" & childnode.FullPath & "\albumart.bmp") Then
-                    bmp = Image.FromFile("C:\" & childnode.FullPath & "\albumart.bmp", True)
+                    bmp = Image.FromStream(New MemoryStream(File.ReadAllBytes("C:\" & childnode.FullPath & "\albumart.bmp")), True)
                     ImageList3.Images.Add(bmp)
                 End If
 

@@ -16,6 +16,7 @@ Partial Public Class form1
         ' before GetNodeAt can find the node under the cursor.
         clientpoint = tr.PointToClient(ptlocation)
         TreeView1.SelectedNode = CType(sender, TreeView).GetNodeAt(clientpoint)
+        If TreeView1.SelectedNode Is Nothing Then Exit Sub
         TreeView1.SelectedNode.EnsureVisible()
         If TreeView1.SelectedNode.ImageIndex = 1 Then
             Me.selnodeindex = Me.TreeView1.SelectedNode.Index
@@ -41,8 +42,11 @@ Partial Public Class form1
             Dim finfo1 As New FileInfo(fi1)
             TextBox1.Text = finfo1.Name
             ' The destination is C:\ plus the node's FullPath, so the tree's node names must match
-            ' the real folder layout under C:\. File.Move throws if a file with that name already
-            ' exists there.
+            ' the real folder layout under C:\. A file whose name is already there is skipped.
+            If File.Exists("C:\" & TreeView1.SelectedNode.FullPath & "\" & finfo1.Name.ToString) Then
+                MsgBox(finfo1.Name & " already exists in this folder.", MsgBoxStyle.Exclamation, "Copy error")
+                Continue For
+            End If
             File.Move(finfo1.FullName, "C:\" & TreeView1.SelectedNode.FullPath & "\" & finfo1.Name.ToString)
             child = New TreeNode(finfo1.Name)
             ' Image index 3 is not 1, so a newly added file node is never accepted as a drop

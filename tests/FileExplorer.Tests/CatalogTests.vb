@@ -75,6 +75,38 @@
         Assert.AreEqual({"b.mp3"}, Directory.GetFiles(OnDrive("C", "MP3 Catalogs", "Metal")).Select(AddressOf Path.GetFileName).ToArray())
     End Sub
 
+    <Test> Public Sub RenameEndedUnchangedOrOfTheRootLeavesLabelEditingOff()
+        Catalogs("Rock")
+        Start()
+        Assert.AreEqual(0, Rename("Rock", Nothing).Count)
+        Assert.IsFalse(Main.TreeView1.LabelEdit)
+        Assert.AreEqual({"Rock"}, Children(Main.TreeView1.Nodes(0)))
+
+        Main.TreeView1.SelectedNode = Main.TreeView1.Nodes(0)
+        Dim seen = Answering("OK", Sub() Main.MenuItem22.PerformClick())
+        StringAssert.Contains("You cannot rename the root node", seen.Single())
+        Assert.IsFalse(Main.TreeView1.LabelEdit)
+    End Sub
+
+    <Test> Public Sub ClickingATreeFileReadsItsTagEvenScrolledAndBlankSpaceDoesNothing()
+        For track = 1 To 60
+            MakeMp3(OnDrive("C", "MP3 Catalogs", "Rock", "t" & track.ToString("00") & ".mp3"), "T" & track)
+        Next
+        Start()
+        NodeOf("Rock").Expand()
+        Main.TreeView1.TopNode = NodeOf("t30.mp3")
+        Application.DoEvents()
+        Dim bounds = NodeOf("t30.mp3").Bounds
+        Field("pt") = New Drawing.Point(bounds.X + 5, bounds.Y + bounds.Height \ 2)
+        Handler("TreeView1_Click")
+        Assert.AreEqual("T30", Main.TextTitle.Text)
+
+        Main.TreeView1.Nodes(0).Collapse()
+        Field("pt") = New Drawing.Point(5, Main.TreeView1.ClientSize.Height - 5)
+        Handler("TreeView1_Click")
+        Assert.AreEqual("T30", Main.TextTitle.Text)
+    End Sub
+
     <Test> Public Sub DeleteRemovesEmptyCatalogsRecyclesDeeperItemsAndKeepsTheRoot()
         Catalogs("Empty")
         MakeMp3(OnDrive("C", "MP3 Catalogs", "Rock", "a.mp3"), "A")

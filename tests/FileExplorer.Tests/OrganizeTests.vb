@@ -56,6 +56,24 @@
         Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, NodeOf("Jazz").Bounds, {outside}, DataFormats.FileDrop))
         Assert.IsTrue(IO.File.Exists(OnDrive("C", "MP3 Catalogs", "Jazz", "c.mp3")))
         Assert.AreEqual({"a.mp3", "c.mp3"}, Listed())
+
+        Dim blank As New Drawing.Rectangle(0, Main.TreeView1.ClientSize.Height - 20, 10, 10)
+        Dim same = MakeMp3(OnDrive("D", "a.mp3"), "Other"), fresh = MakeMp3(OnDrive("D", "d.mp3"), "D")
+        Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, blank, {fresh}, DataFormats.FileDrop))
+        Dim seen = Answering("OK", Sub() Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, NodeOf("Jazz").Bounds, {same, fresh}, DataFormats.FileDrop)))
+        StringAssert.Contains("a.mp3 already exists", seen.Single())
+        Assert.IsTrue(IO.File.Exists(same))
+        Assert.IsTrue(IO.File.Exists(OnDrive("C", "MP3 Catalogs", "Jazz", "d.mp3")))
+
+        MakeMp3(OnDrive("C", "MP3 Catalogs", "Rock", "a.mp3"), "Old")
+        Main.ListView2.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "a.mp3").Selected = True
+        Dim jazzA = Main.ListView2.SelectedItems(0).SubItems(4).Text
+        Field("copyexplorerfile") = False
+        Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, blank, jazzA))
+        seen = Answering("OK", Sub() Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, NodeOf("Rock").Bounds, jazzA)))
+        StringAssert.Contains("already exists", seen.Single())
+        Assert.AreEqual("A", TagField(OnDrive("C", "MP3 Catalogs", "Jazz", "a.mp3"), 125, 1))
+        Assert.AreEqual("O", TagField(OnDrive("C", "MP3 Catalogs", "Rock", "a.mp3"), 125, 1))
     End Sub
 
     <Test> Public Sub DeleteSendsSelectedCatalogFilesToTheRecycleBin()
@@ -115,6 +133,28 @@
         Answering("OK", Sub() Main.MenuItem34.PerformClick())
         Assert.IsFalse(IO.File.Exists(OnDrive("C", "MP3 Catalogs", "Rock", "albumart.jpg")))
         Assert.IsTrue(IO.File.Exists(Path.Combine(Root, "RECYCLER", "albumart.jpg")))
+
+        Main.MenuItem32.PerformClick()
+        Main.TreeView1.SelectedNode = NodeOf("Jazz")
+        seen = Answering("OK", Sub() Main.MenuItem34.PerformClick())
+        StringAssert.Contains("Album Art removed", seen.Single())
+        Assert.IsFalse(IO.File.Exists(OnDrive("C", "MP3 Catalogs", "Jazz", "albumart.jpg")))
+    End Sub
+
+    <Test> Public Sub ClosingTheTagPanelOverAnAlbumWithArtButNoTracksShowsTheArt()
+        Organize()
+        Using picture As New Drawing.Bitmap(8, 8)
+            picture.Save(OnDrive("C", "MP3 Catalogs", "Jazz", "albumart.bmp"), Drawing.Imaging.ImageFormat.Bmp)
+        End Using
+        Main.MenuItem32.PerformClick()
+        Main.ListView3.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Jazz").Selected = True
+        Main.directorysearchorganize(OnDrive("C", "MP3 Catalogs", "Jazz").Replace(Root & "/C/", "C:\"))
+        Dim height = Main.ListView2.Height
+        Main.MenuItem24.PerformClick()
+        Main.MenuItem24.PerformClick()
+        Assert.IsTrue(Main.Panel2.Visible)
+        Assert.AreEqual(height - Main.Panel2.Height, Main.ListView2.Height)
+        Assert.AreEqual("", Main.mediapanelalbum.Text)
     End Sub
 
     <Test> Public Sub ClickingAnAlbumShowsItsArtAndFirstTrackAndTakesDroppedFiles()
@@ -136,6 +176,20 @@
         Dim jazz = Main.ListView3.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Jazz")
         Handler("ListView3_DragDrop", DropAt(Main.ListView3, jazz.Bounds, Main.ListView2.SelectedItems(0).SubItems(4).Text))
         Assert.IsTrue(IO.File.Exists(OnDrive("C", "MP3 Catalogs", "Jazz", "a.mp3")))
+        Assert.AreEqual({"b.mp3"}, Listed())
+
+        MakeMp3(OnDrive("D", "Music", "e.mp3"), "E")
+        Handler("ListView3_DragDrop", DropAt(Main.ListView3, jazz.Bounds, {OnDrive("D", "Music", "e.mp3")}, DataFormats.FileDrop))
+        Assert.IsTrue(IO.File.Exists(OnDrive("D", "Music", "e.mp3")))
+        Handler("ListView3_DragDrop", DropAt(Main.ListView3, jazz.Bounds, New DirectoryInfo("D:\Music").GetFiles()(0).FullName))
+        Assert.IsTrue(IO.File.Exists(OnDrive("C", "MP3 Catalogs", "Jazz", "e.mp3")))
+        Assert.AreEqual({"b.mp3"}, Listed())
+
+        MakeMp3(OnDrive("C", "MP3 Catalogs", "Jazz", "b.mp3"), "Other")
+        Main.ListView2.Items(0).Selected = True
+        Dim seen = Answering("OK", Sub() Handler("ListView3_DragDrop", DropAt(Main.ListView3, jazz.Bounds, Main.ListView2.SelectedItems(0).SubItems(4).Text)))
+        StringAssert.Contains("already exists", seen.Single())
+        Assert.IsTrue(IO.File.Exists(OnDrive("C", "MP3 Catalogs", "Rock", "b.mp3")))
         Assert.AreEqual({"b.mp3"}, Listed())
     End Sub
 End Class

@@ -108,6 +108,17 @@
         Assert.IsFalse(IO.File.Exists(OnDrive("D", "Music", "x.mp3")))
         Assert.AreEqual("Rock", NodeOf("x.mp3").Parent.Text)
         Assert.AreEqual(0, Main.ListView1.Items.Count)
+
+        MakeMp3(OnDrive("D", "Music", "a.mp3"), "Other")
+        Search("Local Disk D:\")
+        Main.ListView1.Items(0).Selected = True
+        source = Main.ListView1.Items(0).SubItems(2).Text
+        Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, New Drawing.Rectangle(0, Main.TreeView1.ClientSize.Height - 20, 10, 10), source))
+        seen = Answering("OK", Sub() Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, NodeOf("Rock").Bounds, source)))
+        StringAssert.Contains("already exists", seen.Single())
+        Assert.AreEqual("A", TagField(OnDrive("C", "MP3 Catalogs", "Rock", "a.mp3"), 125, 1))
+        Assert.IsTrue(IO.File.Exists(OnDrive("D", "Music", "a.mp3")))
+        Assert.AreEqual(1, Main.ListView1.Items.Count)
     End Sub
 
     <Test> Public Sub FromTheCdRomDriveResultsAreCopied()

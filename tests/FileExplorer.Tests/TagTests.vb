@@ -30,6 +30,32 @@
         Assert.AreEqual("", Main.TextTitle.Text)
     End Sub
 
+    <Test> Public Sub ReadHeaderLeavesTheFieldsBlankForAFileWithoutATag()
+        Start()
+        Main.ComboBox1.SelectedIndex = 17
+        Field("filename") = MakeMp3(OnDrive("D", "a.mp3"), audio:=32000)
+        Main.readheader()
+        Assert.AreEqual({"", "", "", "", ""}, {Main.TextTitle.Text, Main.TextArtist.Text, Main.TextAlbum.Text, Main.TextYear.Text, Main.TextComments.Text})
+        Assert.AreEqual("", Main.Lbltitle.Text)
+        Assert.AreEqual("Unknown", Main.ComboBox1.Text)
+        Assert.AreEqual("0:02", Main.Lblduration.Text)
+    End Sub
+
+    <Test> Public Sub ReadHeaderTestsEveryByteAfterAFalseSyncAndStopsAtTheEnd()
+        Start()
+        Dim file = OnDrive("D", "a.mp3")
+        Dim data = New Byte() {&HFF, 0, 0, &HFF, &HFF, &HFB, &H90, 0}.Concat(New Byte(199) {}).ToArray()
+        IO.File.WriteAllBytes(file, data)
+        Field("filename") = file
+        Main.readheader()
+        Assert.AreEqual("Header found at 4 Bytes", Main.Lblheader.Text)
+        Assert.AreEqual("128", Main.Lblbitrate.Text)
+
+        IO.File.WriteAllBytes(file, Enumerable.Repeat(New Byte() {&HFF, 0, 0}, 100).SelectMany(Function(b) b).ToArray())
+        Main.readheader()
+        Assert.AreEqual("Unable to locate reliable header!", Main.Lblheader.Text)
+    End Sub
+
     <Test> Public Sub WriteHeaderOverwritesAnExistingTag()
         Start()
         Dim file = MakeMp3(OnDrive("D", "a.mp3"), "Old", "Old", "Old", "1980", "Old", 1)
@@ -61,6 +87,25 @@
         Assert.AreEqual(4128, New FileInfo(file).Length)
         Assert.AreEqual("TAG" & "Title".PadRight(30), TagField(file, 128, 33))
         Assert.AreEqual("99  " & New String(" "c, 31), TagField(file, 35, 35))
+    End Sub
+
+    <Test> Public Sub NoGenreSelectedIsWrittenAsNoneAndReadBackAsUnknown()
+        Start()
+        Dim files = {MakeMp3(OnDrive("D", "a.mp3"), "A", genre:=3), MakeMp3(OnDrive("D", "b.mp3"), "B", genre:=3)}
+        Main.ComboBox1.SelectedIndex = -1
+        Field("filename") = files(0)
+        Main.writeheader()
+        Main.ListView1.Items.Add(New ListViewItem({"b.mp3", "", files(1)})).Selected = True
+        Main.GenreBox.Checked = True
+        Handler("Button1_Click")
+        For Each file In files
+            Assert.AreEqual(255, IO.File.ReadAllBytes(file).Last())
+            IO.File.Open(file, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+            Main.ComboBox1.SelectedIndex = 0
+            Field("filename") = file
+            Main.readheader()
+            Assert.AreEqual("Unknown", Main.ComboBox1.Text)
+        Next
     End Sub
 
     <Test> Public Sub BatchWriterWritesOnlyTheTickedFieldsToEverySelectedFile()
