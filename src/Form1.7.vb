@@ -591,6 +591,8 @@ Partial Public Class form1
         Dim Path As System.IO.FileInfo
         Dim filepath As String
         Dim Point As Point = treeview2.PointToClient(New Point(e.X, e.Y))
+        ' Only a text drag names a file to take; a file drop moves nothing here.
+        If Not e.Data.GetDataPresent(DataFormats.Text) Then Exit Sub
         filepath = e.Data.GetData(DataFormats.Text).ToString
         Path = New System.IO.FileInfo(filepath)
         treeview1.SelectedNode = CType(sender, TreeView).GetNodeAt(Point)

@@ -317,6 +317,7 @@ Partial Public Class form1
             copyexplorerfilesub(sender, e)
         End If
         If organizemode = True And copyexplorerfile = False Then
+            If Not e.Data.GetDataPresent(DataFormats.Text) Then Exit Sub
             Dim filename1 As String = ""
             filename1 = (e.Data.GetData(DataFormats.Text)).ToString
             Dim file As FileInfo

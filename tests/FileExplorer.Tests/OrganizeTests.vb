@@ -69,6 +69,7 @@
         Main.ListView2.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "a.mp3").Selected = True
         Dim jazzA = Main.ListView2.SelectedItems(0).SubItems(4).Text
         Field("copyexplorerfile") = False
+        Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, NodeOf("Rock").Bounds, {jazzA}, DataFormats.FileDrop))
         Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, blank, jazzA))
         seen = Answering("OK", Sub() Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, NodeOf("Rock").Bounds, jazzA)))
         StringAssert.Contains("already exists", seen.Single())

@@ -103,6 +103,8 @@
         Main.TreeView1.ExpandAll()
         Dim seen = Answering("OK", Sub() Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, NodeOf("a.mp3").Bounds, source)))
         StringAssert.Contains("You must drag files to a folder", seen.Single())
+        Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, NodeOf("Rock").Bounds, {OnDrive("D", "Music", "x.mp3")}, DataFormats.FileDrop))
+        Assert.IsTrue(IO.File.Exists(OnDrive("D", "Music", "x.mp3")))
         Run("TreeView1_DragDrop", Main.TreeView1, DropAt(Main.TreeView1, NodeOf("Rock").Bounds, source))
         Assert.IsTrue(IO.File.Exists(OnDrive("C", "MP3 Catalogs", "Rock", "x.mp3")))
         Assert.IsFalse(IO.File.Exists(OnDrive("D", "Music", "x.mp3")))
