@@ -192,6 +192,8 @@ Partial Public Class form1
                     End If
                 End If
             End If
+        Catch ex As Exception When TypeOf ex Is IOException Or TypeOf ex Is UnauthorizedAccessException
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Album Art Error")
         Catch
         End Try
         'refresh the albumview
