@@ -605,10 +605,7 @@ Partial Public Class form1
         End If
         ' When getcdromstate returns True the file is copied and the source stays; otherwise
         ' it is moved. A file of that name already in the target folder stops the drop.
-        If System.IO.File.Exists("C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString) Then
-            MsgBox("A file of this name already exists in this folder.", MsgBoxStyle.Exclamation, "Copy error")
-            Exit Sub
-        End If
+        If TargetTaken(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString) Then Exit Sub
         If getcdromstate() = True Then
             Windows.Forms.Cursor.Current = Cursors.WaitCursor
             System.IO.File.Copy(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString)
@@ -665,11 +662,7 @@ Partial Public Class form1
         Else : If listview2.SelectedItems.Item(0).Text = Path.Name Then
 
                 ' Another file of this name in the target folder stops the drop.
-                If System.IO.File.Exists("C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString) And filepath <> "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString Then
-                    MsgBox("A file of this name already exists in this folder.", MsgBoxStyle.Exclamation, "Copy error")
-                    tv1drag = False
-                    Exit Sub
-                End If
+                If TargetTaken(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString) Then tv1drag = False : Exit Sub
                 System.IO.File.Move(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString)
 
                 ' A drop onto the folder the file already lives in leaves the list and tree

@@ -122,10 +122,7 @@ Partial Public Class form1
         TextBox1.Text = CStr(TreeView1.SelectedNode.Index)
 
         ' Another file of this name in the album stops the drop.
-        If File.Exists("C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name.ToString) And lv3filetocopy <> "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name.ToString Then
-            MsgBox("A file of this name already exists in this folder.", MsgBoxStyle.Exclamation, "Copy error")
-            Exit Sub
-        End If
+        If TargetTaken(lv3filetocopy, "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name.ToString) Then Exit Sub
         ' The move happens before the path comparison, so the list and tree updates below run
         ' only when the file really changed folder.
         System.IO.File.Move(lv3filetocopy, "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name.ToString)
@@ -579,6 +576,16 @@ Partial Public Class form1
 
     Private Sub MenuItem16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click
     End Sub
+
+    ''' <summary>
+    ''' True, once the user is told, when a file other than source already stands at target, so a
+    ''' drop must not move or copy onto it. A drop onto the file's own folder is let through.
+    ''' </summary>
+    Private Function TargetTaken(ByVal source As String, ByVal target As String) As Boolean
+        If Not File.Exists(target) Or source = target Then Return False
+        MsgBox("A file of this name already exists in this folder.", MsgBoxStyle.Exclamation, "Copy error")
+        Return True
+    End Function
 
     Private Function HasExclusiveAccess(ByVal Filename As String, Optional ByVal WaitInSeconds As Integer = 5) As Boolean
         Dim hasAccess As Boolean

@@ -30,6 +30,15 @@
         Main.directorysearchorganize(OnDrive("C", "MP3 Catalogs", "Rock").Replace(Root & "/C/", "C:\"))
     End Sub
 
+    ''' <summary>As Organize, then an albumart.bmp in catalog and the album view shown.</summary>
+    Private Sub AlbumViewWithArtIn(ByVal catalog As String)
+        Organize()
+        Using picture As New Drawing.Bitmap(8, 8)
+            picture.Save(OnDrive("C", "MP3 Catalogs", catalog, "albumart.bmp"), Drawing.Imaging.ImageFormat.Bmp)
+        End Using
+        Main.MenuItem32.PerformClick()
+    End Sub
+
     <Test> Public Sub ReorganizeModeListsACatalogWithBitrateDurationAndArtistAndGoesBack()
         Organize()
         Assert.AreEqual("Reorganize Mode", Main.StatusBarPanel1.Text)
@@ -143,11 +152,7 @@
     End Sub
 
     <Test> Public Sub ClosingTheTagPanelOverAnAlbumWithArtButNoTracksShowsTheArt()
-        Organize()
-        Using picture As New Drawing.Bitmap(8, 8)
-            picture.Save(OnDrive("C", "MP3 Catalogs", "Jazz", "albumart.bmp"), Drawing.Imaging.ImageFormat.Bmp)
-        End Using
-        Main.MenuItem32.PerformClick()
+        AlbumViewWithArtIn("Jazz")
         Main.ListView3.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Jazz").Selected = True
         Main.directorysearchorganize(OnDrive("C", "MP3 Catalogs", "Jazz").Replace(Root & "/C/", "C:\"))
         Dim height = Main.ListView2.Height
@@ -159,11 +164,7 @@
     End Sub
 
     <Test> Public Sub ClickingAnAlbumShowsItsArtAndFirstTrackAndTakesDroppedFiles()
-        Organize()
-        Using picture As New Drawing.Bitmap(8, 8)
-            picture.Save(OnDrive("C", "MP3 Catalogs", "Rock", "albumart.bmp"), Drawing.Imaging.ImageFormat.Bmp)
-        End Using
-        Main.MenuItem32.PerformClick()
+        AlbumViewWithArtIn("Rock")
         Dim rock = Main.ListView3.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Rock")
         Dim where = rock.Bounds
         Dim click As New MouseEventArgs(MouseButtons.Left, 1, where.X + where.Width \ 2, where.Y + where.Height \ 2, 0)
