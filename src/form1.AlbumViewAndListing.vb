@@ -2,7 +2,6 @@ Imports System.IO
 
 Partial Public Class form1
     Inherits System.Windows.Forms.Form
-#Region " Windows Form Designer generated code "
 
     ''' <summary>
     ''' Rebuilds ListView3 with one item per top-level folder of TreeView1, in the same order,
@@ -631,8 +630,5 @@ Partial Public Class form1
             TextBox1.Text = readfileinfo.FullName
         Next
     End Sub
-
-#End Region
-
 
 End Class

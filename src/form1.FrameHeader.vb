@@ -7,15 +7,11 @@ Imports System.Management
 Imports Scripting
 Imports VB = Microsoft.VisualBasic
 Imports Microsoft.VisualBasic.FileIO
-Imports ADODB
 Imports System.Web.UI
 Imports Microsoft.Win32
 Partial Public Class form1
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
     ''' <summary>
     ''' Scans from the reader's current position for the first 255 byte whose next two bytes pass
     ''' the range check, then fills the labels from those bytes. binaryinput must already be open on
@@ -238,7 +234,6 @@ Partial Public Class form1
             Lblheader.Text = "Unable to locate reliable header!"
         End If
     End Sub
-    'SORT TRIAL !!!!!!!
     ''' <summary>
     ''' clkstate flips on every click, whatever the column. A different column therefore gets the
     ''' opposite direction to the last click rather than starting fresh. Assigning
@@ -255,7 +250,4 @@ Partial Public Class form1
             End If
         End If
     End Sub
-    '
-    '.................SHELL WASTEBASKET
-    '
 End Class

@@ -8,10 +8,7 @@ Imports System.Data.SqlClient
 Imports System.Security.Cryptography
 
 Partial Public Class form1
-#Region " Designer"
     Inherits System.Windows.Forms.Form
-
-#Region " Windows Form Designer generated code "
 
     ''' <summary>
     ''' Entry point. STAThread is required because Windows Forms controls and dialogs such as
@@ -23,9 +20,5 @@ Partial Public Class form1
         ' ends the program.
         System.Windows.Forms.Application.Run(New form1)
     End Sub
-
-#End Region
-
-#End Region
 
 End Class

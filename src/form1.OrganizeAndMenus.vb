@@ -5,21 +5,6 @@ Imports System.IO
 Partial Public Class form1
     Inherits System.Windows.Forms.Form
 
-
-#Region "Variables"
-
-
-#End Region
-
-#Region "Form Resize"
-
-#End Region
-
-#Region "Main Panel Resize Events"
-
-
-#End Region
-
 #Region "Treeview Events"
 
     Private Sub MenuItem7_Click( _

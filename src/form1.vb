@@ -1,12 +1,10 @@
 Option Strict Off
 Option Explicit On 
-Imports ADODB.FieldAttributeEnum
 Imports System.Threading
 Imports System.IO
 Imports System.io.File
 Imports System.Drawing.Image
 Imports Microsoft.Win32
-Imports Mp3.mp3Info
 Imports System.Runtime.InteropServices
 Imports System.DirectoryServices
 Imports Microsoft.VisualBasic
