@@ -152,10 +152,9 @@ Partial Public Class form1
     End Sub
 
     Private Sub MenuItem33_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem33.Click
-        Dim vw3 As Boolean = True
         Try
             'select the node in filetreeview that corresponds to the item in the albumview
-            If albumview = vw3 Then
+            If albumview = True Then
                 TreeView1.SelectedNode = Me.GetNode(ListView3.SelectedItems(0).Text, Me.TreeView1.Nodes)
             End If
             Dim albumart As FileInfo
@@ -193,7 +192,7 @@ Partial Public Class form1
         Catch
         End Try
         'refresh the albumview
-        If albumview = vw3 Then
+        If albumview = True Then
             ' The refresh sits outside the Try, so it runs even after a failed copy.
             Me.MenuItem32_Click(sender, e)
             Me.MenuItem32_Click(sender, e)
@@ -202,9 +201,8 @@ Partial Public Class form1
     End Sub
 
     Private Sub MenuItem34_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem34.Click
-        Dim vw4 As Boolean = True
         Try
-            If albumview = vw4 Then
+            If albumview = True Then
                 'select the node in filetreeview that corresponds to the item in the albumview
                 TreeView1.SelectedNode = Me.GetNode(ListView3.SelectedItems(0).Text, Me.TreeView1.Nodes)
             Else
@@ -217,14 +215,14 @@ Partial Public Class form1
             ' jpg and a second click removes the bmp.
             If albumart.Exists Then
                 'delete the jpg albumart file; only the album view shows its image
-                If albumview = vw4 Then Me.ImageList3.Images.RemoveAt(Me.ListView3.SelectedItems(0).ImageIndex)
+                If albumview = True Then Me.ImageList3.Images.RemoveAt(Me.ListView3.SelectedItems(0).ImageIndex)
                 If HasExclusiveAccess("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg") Then
                     Me.SafeDelete("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg")
                 End If
             Else
                 If bmpart.Exists Then
                     'delete the bmp albumart file
-                    If albumview = vw4 Then Me.ImageList3.Images.RemoveAt(Me.ListView3.SelectedItems(0).ImageIndex)
+                    If albumview = True Then Me.ImageList3.Images.RemoveAt(Me.ListView3.SelectedItems(0).ImageIndex)
                     If HasExclusiveAccess("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp") Then
                         Me.SafeDelete("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp")
                     End If
@@ -243,7 +241,7 @@ Partial Public Class form1
             ' The confirmation appears only outside album view.
             MsgBox("Album Art removed sucessfully", 0, "Album Art Removed")
         Else : End If
-        If albumview = vw4 Then
+        If albumview = True Then
             Me.MenuItem7_Click(sender, e)
             Me.MenuItem7_Click(sender, e)
             Me.MenuItem32_Click(sender, e)
@@ -253,10 +251,9 @@ Partial Public Class form1
 
     Private Sub ListView3_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles ListView3.MouseDown
 
-        Dim vp2 As Boolean = True
         ' Panel2 is collapsed first and its height given back. This keeps ListView1 and
         ' ListView2 shorter by Panel2.Height exactly while Panel2 is visible.
-        If Panel2.Visible = vp2 Then
+        If Panel2.Visible = True Then
             Panel2.Visible = False
             Panel2.Hide()
             ListView1.Height += Panel2.Height 'use for resizing the filelistview
@@ -300,7 +297,7 @@ Partial Public Class form1
                 End If
             End If
         Else
-            If Panel2.Visible = vp2 Then
+            If Panel2.Visible = True Then
                 ListView1.Height += Panel2.Height 'use for resizing the filelistview
                 ListView2.Height += Panel2.Height
                 Panel2.Hide()
@@ -348,10 +345,9 @@ Partial Public Class form1
     End Sub
 
     Private Sub MenuItem35_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem35.Click
-        Dim av3 As Boolean = True
         ' MenuItem35's check mark and MenuItem41's enabled state flip together: MenuItem41 is
         ' usable only while MenuItem35 is unchecked.
-        If MenuItem35.Checked = av3 Then
+        If MenuItem35.Checked = True Then
             Me.MenuItem32_Click(sender, e)
             MenuItem35.Checked = False
             MenuItem41.Enabled = True

@@ -13,16 +13,15 @@ Partial Public Class form1
         Handles MenuItem7.Click
 
 
-        Const DONE As Boolean = True
 
         expandednodeslist.Items.Clear()
 
         ' A checked item means the form is in reorganize mode. This branch therefore returns to
         ' catalog mode, and the other branch enters reorganize mode.
-        If MenuItem7.Checked = DONE Then
+        If MenuItem7.Checked = True Then
 
             ' Album art is switched off through its own handler before its menu item is disabled.
-            If MenuItem32.Checked = DONE Then
+            If MenuItem32.Checked = True Then
                 'If album art mode is on turn it off
                 MenuItem32_Click(sender, e)
                 MenuItem32.Enabled = False
@@ -73,7 +72,7 @@ Partial Public Class form1
             End If
 
 
-            If MenuItem6.Checked = DONE Then
+            If MenuItem6.Checked = True Then
                 ToolBar1.Buttons(13).Visible = True
             End If
 
@@ -170,7 +169,6 @@ Partial Public Class form1
             ByVal sender As System.Object, _
             ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles ListView2.ItemDrag
 
-        Const DONE As Boolean = True
 
         ' Stays False for the whole drag and is set back to True only at the end of a completed
         ' handler.
@@ -210,8 +208,8 @@ Partial Public Class form1
         populatetreeview("C:\MP3 Catalogs", TreeView1.Nodes(0))
         TreeView1.TopNode.Expand()
 
-        If donepopulating = DONE Then
-            If albumview = False And tv1drag = DONE Then
+        If donepopulating = True Then
+            If albumview = False And tv1drag = True Then
                 TreeView1.SelectedNode = GetNode(child.Text, TreeView1.Nodes).Parent
                 TreeView1.SelectedNode.Expand()
             End If
@@ -223,13 +221,13 @@ Partial Public Class form1
         Try
 
 
-            If albumview = False AndAlso tv1drag = DONE Then
+            If albumview = False AndAlso tv1drag = True Then
 
                 TreeView1.SelectedNode = GetNode(TreeView1.SelectedNode.Text, TreeView1.Nodes)
                 'IF ALBUM ART MODE IS TRUE THEN SELECT NODE VIA LV 3 ITEM NAME
             End If
 
-            If albumview = DONE Then
+            If albumview = True Then
                 TreeView1.SelectedNode = GetNode(ListView3.GetItemAt(lv3x, lv3y).Text, TreeView1.Nodes)
                 selnodeindex = ListView3.GetItemAt(lv3x, lv3y).Index ' get the index of lv in which the drag ocured and use this to reselect this item after the drag has ocured and the listview3 has been populated with the correct item in it
             End If
@@ -242,7 +240,7 @@ Partial Public Class form1
         End Try
 
 
-        If Me.tv1drag = DONE Or lv3drag = DONE Then
+        If Me.tv1drag = True Or lv3drag = True Then
 
             directorysearchorganize("C:\" & TreeView1.SelectedNode.FullPath)
 
@@ -261,9 +259,8 @@ Partial Public Class form1
 
     Private Sub TreeView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TreeView1.DoubleClick
 
-        Const DONE As Boolean = True
 
-        If organizemode = DONE Then
+        If organizemode = True Then
             If TreeView1.SelectedNode Is TreeView1.TopNode Then
                 TreeView1.TopNode.Expand()
                 Exit Sub
@@ -543,9 +540,8 @@ Partial Public Class form1
 
         '...refresh treeview
 
-        Const DONE As Boolean = True
 
-        If organizemode = DONE Then
+        If organizemode = True Then
             TreeView1.ShowPlusMinus = True
         End If
         If organizemode = False Then
@@ -594,9 +590,8 @@ Partial Public Class form1
 
     Private Sub MenuItem22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem22.Click
 
-        Const DONE As Boolean = True
 
-        If albumview = DONE Then
+        If albumview = True Then
             MsgBox("Please rename directories from  tree-mode rather than album art-mode", , "Rename unsupported")
             Exit Sub
         End If
@@ -619,7 +614,7 @@ Partial Public Class form1
         TreeView1.LabelEdit = True
         ListView3.LabelEdit = True
         TreeView1.SelectedNode.BeginEdit()
-        If albumview = DONE Then
+        If albumview = True Then
             ListView3.SelectedItems(0).BeginEdit()
         End If
 
@@ -630,7 +625,6 @@ Partial Public Class form1
 
     Private Sub TreeView1_AfterLabelEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles TreeView1.AfterLabelEdit
 
-        Const DONE As Boolean = True
         ' e.Label is Nothing when the edit ends without a change, which leaves just the root
         ' folder plus a backslash here; the edit then ends with nothing renamed.
         afternodename = "C:\MP3 Catalogs\" & e.Label
@@ -698,7 +692,7 @@ Partial Public Class form1
         ListView3.LabelEdit = False
         '...REPOPULATES TREE AND ITEM ART PANE
 
-        If albumview = DONE Then
+        If albumview = True Then
             ' MenuItem32_Click toggles album view, so calling it twice turns it off and on again,
             ' redrawing the pane with the new names.
             MenuItem32_Click(sender, e)
@@ -710,7 +704,6 @@ Partial Public Class form1
 
     Private Sub MenuItem24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem24.Click
 
-        Const DONE As Boolean = True
 
         Dim thumbinfo As IO.FileInfo
         Dim thumbinfob As IO.FileInfo
@@ -723,8 +716,8 @@ Partial Public Class form1
 
             ' The tag panel and the album art panel share the space under the lists, so the art
             ' panel is hidden and its height returned first.
-            If albumview = DONE Then
-                If Panel2.Visible = DONE Then
+            If albumview = True Then
+                If Panel2.Visible = True Then
 
                     ListView1.Height = ListView1.Height + Panel2.Height
                     ListView2.Height = ListView2.Height + Panel2.Height
@@ -756,7 +749,7 @@ Partial Public Class form1
         End If
 
 
-        If MenuItem24.Checked = DONE Then
+        If MenuItem24.Checked = True Then
 
             MenuItem24.Checked = False
 
@@ -773,8 +766,8 @@ Partial Public Class form1
                 thumbinfo = New IO.FileInfo("C:" & "\" & TreeView1.SelectedNode.FullPath & "\albumart.bmp")
                 thumbinfob = New IO.FileInfo("C:" & "\" & TreeView1.SelectedNode.FullPath & "\albumart.jpg")
 
-                If Panel2.Visible = False And (thumbinfo.Exists = DONE Or thumbinfob.Exists = DONE) Then
-                    Panel2.Visible = DONE
+                If Panel2.Visible = False And (thumbinfo.Exists = True Or thumbinfob.Exists = True) Then
+                    Panel2.Visible = True
                     Panel2.Show()
 
 

@@ -404,9 +404,7 @@ Partial Public Class form1
     ''' (LargeIcon).
     ''' </summary>
     Private Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
-        Dim cVar As Boolean
-        cVar = True
-        If Me.MenuItem29.Checked = cVar Then
+        If Me.MenuItem29.Checked = True Then
             Exit Sub
         End If
         MenuItem27_Click_1(sender, e)
@@ -415,10 +413,8 @@ Partial Public Class form1
     End Sub
 
     Private Sub MenuItem30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem30.Click
-        Dim cVar As Boolean
-        cVar = True
 
-        If Me.MenuItem30.Checked = cVar Then
+        If Me.MenuItem30.Checked = True Then
             Exit Sub
         End If
         MenuItem28_Click_1(sender, e)
@@ -792,37 +788,29 @@ Partial Public Class form1
     ''' Ticking any field box enables the batch button; unticking never disables it.
     ''' </summary>
     Private Sub ArtistBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ArtistBox.CheckedChanged
-        Dim bVar As Boolean
-        bVar = True
 
-        If ArtistBox.Checked = bVar Then
+        If ArtistBox.Checked = True Then
             Button1.Enabled = True
         End If
     End Sub
 
     Private Sub AlbumBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AlbumBox.CheckedChanged
-        Dim bVar As Boolean
-        bVar = True
 
-        If AlbumBox.Checked = bVar Then
+        If AlbumBox.Checked = True Then
             Button1.Enabled = True
         End If
     End Sub
 
     Private Sub YearBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles YearBox.CheckedChanged
-        Dim bVar As Boolean
-        bVar = True
 
-        If YearBox.Checked = bVar Then
+        If YearBox.Checked = True Then
             Button1.Enabled = True
         End If
     End Sub
 
     Private Sub GenreBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GenreBox.CheckedChanged
-        Dim bVar As Boolean
-        bVar = True
 
-        If GenreBox.Checked = bVar Then
+        If GenreBox.Checked = True Then
             Button1.Enabled = True
         End If
     End Sub
@@ -833,8 +821,6 @@ Partial Public Class form1
     Private Sub MenuItem32_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem32.Click
         Dim tempcolor As Color
         Dim tempcolor2 As Color
-        Dim bVar As Boolean
-        bVar = True
         If MenuItem32.Checked = False Then
 
 
@@ -858,7 +844,7 @@ Partial Public Class form1
             populatealbumview("C:\MP3 Catalogs", TreeView1.TopNode)
 
         Else
-            If MenuItem32.Checked = bVar Then
+            If MenuItem32.Checked = True Then
                 albumview = False
                 TreeView1.Visible = True
                 ListView3.Visible = False
@@ -870,7 +856,7 @@ Partial Public Class form1
                 MenuItem35.Checked = False
                 ' Panel2's height is returned to both lists before the panel is hidden, so the
                 ' lists fill the space it leaves.
-                If Panel2.Visible = bVar Then
+                If Panel2.Visible = True Then
                     ListView1.Height = ListView1.Height + Panel2.Height
                     ListView2.Height = ListView2.Height + Panel2.Height
                     Panel2.Hide()
