@@ -165,10 +165,10 @@ Partial Public Class form1
             ' second art file in a folder.
             If albumart.Exists Or bmpart.Exists Then
                 If albumart.Exists = True And bmpart.Exists = True Then
-                    MsgBox("More than one Album Art file exists in this directory." & ControlChars.CrLf & "Use Windows Explorer to remove all but one occurence" & ControlChars.CrLf & "of albumart from this directory.", 64, "Mulitple Album Art Error")
+                    MsgBox("More than one Album Art file exists in this directory." & ControlChars.CrLf & "Use Windows Explorer to remove all but one occurence" & ControlChars.CrLf & "of albumart from this directory.", MsgBoxStyle.Information, "Mulitple Album Art Error")
                     Exit Sub
                 End If
-                MsgBox("Album art already exists for this folder. Please delete it and try again", 0, "Album Art Exists")
+                MsgBox("Album art already exists for this folder. Please delete it and try again", MsgBoxStyle.OkOnly, "Album Art Exists")
                 Exit Sub
             Else : 'do the following if there is no album art file in the current directory
                 If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
@@ -227,7 +227,7 @@ Partial Public Class form1
                         Me.SafeDelete("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp")
                     End If
                 Else
-                    MsgBox("This item does not contain Album Art. Choose Add Album Art to create a new image", 0, "No Album Art")
+                    MsgBox("This item does not contain Album Art. Choose Add Album Art to create a new image", MsgBoxStyle.OkOnly, "No Album Art")
                     Exit Sub
                 End If
             End If
@@ -239,7 +239,7 @@ Partial Public Class form1
         'refresh the albumview
         If albumview = False Then
             ' The confirmation appears only outside album view.
-            MsgBox("Album Art removed sucessfully", 0, "Album Art Removed")
+            MsgBox("Album Art removed sucessfully", MsgBoxStyle.OkOnly, "Album Art Removed")
         Else : End If
         If albumview = True Then
             Me.MenuItem7_Click(sender, e)

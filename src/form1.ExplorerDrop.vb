@@ -26,7 +26,7 @@ Partial Public Class form1
         ' Only nodes with image index 1 accept drops; for any other node the drop is refused
         ' before any file is moved.
         If TreeView1.SelectedNode.ImageIndex <> 1 Then
-            MsgBox("Action not allowed. You must drag files to a folder.", 16 + 32, "Copy error")
+            MsgBox("Action not allowed. You must drag files to a folder.", MsgBoxStyle.Critical Or MsgBoxStyle.Question, "Copy error")
             TreeView1.Refresh()
             ListView2.Refresh()
             tv1drag = False

@@ -301,13 +301,13 @@ Partial Public Class form1
         Dim op As SHFILEOPSTRUCT
 
         op.hWnd = 0
-        op.wFunc = 3
+        op.wFunc = FO_DELETE
 
         ' The shell reads pFrom as a list of paths, each ended by a null character, with one more
         ' null closing the list. For example, {"a.mp3", "b.mp3"} becomes "a.mp3" NUL "b.mp3" NUL
         ' NUL. Without the doubled null the list has no end marker.
         op.pFrom = String.Join(vbNullChar, files) & vbNullChar & vbNullChar
-        op.fFlags = 80
+        op.fFlags = FOF_ALLOWUNDO Or FOF_NOCONFIRMATION
 
         ' A result of zero means the shell reported success.
         Return SHFileOperation(op)

@@ -66,7 +66,7 @@ Partial Public Class form1
         CurrentTag.Tag = binaryinput.ReadChars(3)
         If CurrentTag.Tag <> "TAG" Then
             Dim result As Microsoft.VisualBasic.MsgBoxResult
-            result = MsgBox("No Reliable ID3V1 Tag data was found for this file.Possible reasons include:" & vbNewLine & "1: Corrupt File" & vbNewLine & "2: A Different Tag Version Exists For this File (i.e. ID3V2)" & vbNewLine & "To Ignore this warning and write the tag data, click OK. To abort writing this tag data select Cancel", 1, "ID3V1 Tag Error")
+            result = MsgBox("No Reliable ID3V1 Tag data was found for this file.Possible reasons include:" & vbNewLine & "1: Corrupt File" & vbNewLine & "2: A Different Tag Version Exists For this File (i.e. ID3V2)" & vbNewLine & "To Ignore this warning and write the tag data, click OK. To abort writing this tag data select Cancel", MsgBoxStyle.OkCancel, "ID3V1 Tag Error")
 
             If result = MsgBoxResult.Cancel Then
                 FileInput.Close()
@@ -439,7 +439,7 @@ Partial Public Class form1
             litem = ListView2.SelectedItems.Item(0)
 
             ' One confirmation covers the whole selection.
-            dresult = MsgBox("Are you sure you want to send these files to the recycle bin?", 1, "Warning:File Delete")
+            dresult = MsgBox("Are you sure you want to send these files to the recycle bin?", MsgBoxStyle.OkCancel, "Warning:File Delete")
             If dresult = MsgBoxResult.Cancel Then Exit Sub
             For Each litem In ListView2.SelectedItems
                 ' Each pass recycles the first selected item's path from column 4 and removes
