@@ -54,7 +54,7 @@ Public Class Emailer
     Public Function EmailCust(ByVal Email As String, ByVal msgBody As String) As Boolean
         Dim myMail As New MailMessage
         ' True here means the mail was sent; the function returns it unchanged.
-        Dim numErrors As Boolean = True
+        Dim sent As Boolean = True
         Dim strerror As String
 
         myMail.To = MailTo
@@ -69,7 +69,7 @@ Public Class Emailer
         Try
             SmtpMail.Send(myMail)
         Catch ex As Exception
-            numErrors = False
+            sent = False
             strerror = ex.GetBaseException().Message
             MsgBox(strerror)
             Application.OpenForms("Email_Form").Close()
@@ -78,7 +78,7 @@ Public Class Emailer
             myMail = Nothing
             ' Finally also runs after the Catch, so this flag keeps the success message from
             ' showing after an error.
-            If numErrors = True Then
+            If sent = True Then
                 Dim mmsgbox As MsgBoxResult
                 mmsgbox = MsgBox("Email sent successfully!")
                 If mmsgbox = MsgBoxResult.Ok Then
@@ -87,7 +87,7 @@ Public Class Emailer
                 End If
             End If
         End Try
-        Return numErrors
+        Return sent
     End Function
 
 End Class

@@ -39,14 +39,14 @@ Partial Public Class SearchForm
             Dim drvs As String(), drv As String
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
-            Dim fsObr As New FileSystemObject()
-            Dim fsDRVp As Drive
+            Dim fsObject As New FileSystemObject()
+            Dim fsDrive As Drive
             Dim drvType As String
             Dim i As Integer
 
             ' om over alle drives
-            For Each fsDRVp In fsObr.Drives()
-                drvType = fsDRVp.DriveType
+            For Each fsDrive In fsObject.Drives()
+                drvType = fsDrive.DriveType
 
                 Select Case drvType
                     Case 1 'Removable disk
@@ -65,7 +65,7 @@ Partial Public Class SearchForm
 
             Next
            
-            fsObr = Nothing
+            fsObject = Nothing
 
             ' drvs returns an array of logical drives available for the system
             drvs = Directory.GetLogicalDrives
@@ -106,14 +106,14 @@ Partial Public Class SearchForm
           
             Dim drvs As String(), drv As String
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-            Dim fsObr As New FileSystemObject()
-            Dim fsDRVp As Drive
+            Dim fsObject As New FileSystemObject()
+            Dim fsDrive As Drive
             Dim drvType As String
             Dim i As Integer
 
             ' om over alle drives
-            For Each fsDRVp In fsObr.Drives()
-                drvType = fsDRVp.DriveType
+            For Each fsDrive In fsObject.Drives()
+                drvType = fsDrive.DriveType
 
                 Select Case drvType
                     Case 1 'Removable disk
@@ -132,7 +132,7 @@ Partial Public Class SearchForm
 
             Next
            
-            fsObr = Nothing
+            fsObject = Nothing
 
             ' drvs returns an array of logical drives available for the system
             drvs = Directory.GetLogicalDrives

@@ -61,7 +61,6 @@ Partial Public Class form1
             mediapanelalbum.Text = TextAlbum.Text
             mediapanelartist.Text = TextArtist.Text
             mediapanelyear.Text = TextYear.Text
-            Dim myselect As New Point(e.X, e.Y)
             If e.Button = System.Windows.Forms.MouseButtons.Right Then
                 'select the node in filetreeview that corresponds to the item in the albumview
                 TreeView1.SelectedNode = Me.TreeView1.TopNode.Nodes(Me.ListView3.GetItemAt(e.X, e.Y).Index)
@@ -70,13 +69,13 @@ Partial Public Class form1
                     Exit Sub
                 Else
                     MenuItem22.Enabled = False
-                    Dim arv3bmp As FileInfo
-                    Dim arv3album As FileInfo
-                    arv3bmp = New FileInfo("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp")
-                    arv3album = New FileInfo("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg")
+                    Dim bmpart As FileInfo
+                    Dim albumart As FileInfo
+                    bmpart = New FileInfo("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp")
+                    albumart = New FileInfo("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg")
                     ' MenuItem33 adds art and MenuItem34 deletes it. Exactly one of them is
                     ' enabled, depending on whether either art file exists.
-                    If arv3album.Exists Or arv3bmp.Exists Then
+                    If albumart.Exists Or bmpart.Exists Then
                         MenuItem34.Enabled = True 'enable Delete Album Art context menu option, as a piece of Album Art exists
                         MenuItem33.Enabled = False
                     Else
@@ -175,15 +174,15 @@ Partial Public Class form1
                     ' Only names ending in lowercase .jpg or .bmp are copied; anything else
                     ' leaves the folder unchanged.
                     If OpenFileDialog1.FileName.EndsWith(".jpg") Then
-                        Dim test As String = OpenFileDialog1.FileName
+                        Dim artfile As String = OpenFileDialog1.FileName
                         ' Copying without overwrite is enough because the absence of both
                         ' files was checked above.
-                        File.Copy(test, "C:\" & TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg")
+                        File.Copy(artfile, "C:\" & TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg")
                     End If
 
                     If OpenFileDialog1.FileName.EndsWith(".bmp") Then
-                        Dim test As String = OpenFileDialog1.FileName
-                        File.Copy(test, "C:\" & TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp")
+                        Dim artfile As String = OpenFileDialog1.FileName
+                        File.Copy(artfile, "C:\" & TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp")
                     End If
                 End If
             End If
@@ -265,35 +264,35 @@ Partial Public Class form1
         If myselecteditem Is Nothing Then Exit Sub
         TextBox1.Text = CStr(myselecteditem.Text)
         Me.TreeView1.SelectedNode = Me.GetNode(myselecteditem.Text, Me.TreeView1.Nodes)
-        Dim ch07result As FileInfo
+        Dim bmpresult As FileInfo
         Dim albumresult As FileInfo
-        ch07result = New FileInfo("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp")
+        bmpresult = New FileInfo("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp")
         albumresult = New FileInfo("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg")
         ' When MenuItem24 is checked, the preview panel stays hidden even if art exists.
-        If (albumresult.Exists Or ch07result.Exists) And MenuItem24.Checked = False Then
+        If (albumresult.Exists Or bmpresult.Exists) And MenuItem24.Checked = False Then
             Panel2.Visible = True
             Panel2.Show()
             ListView1.Height -= Panel2.Height 'use for resizing the filelistview
             ListView2.Height -= Panel2.Height
-            Dim vs As System.IO.FileStream
+            Dim bmpstream As System.IO.FileStream
             PictureBox1.SizeMode = PictureBoxSizeMode.StretchImage
-            If ch07result.Exists = True AndAlso HasExclusiveAccess("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp") = True Then
+            If bmpresult.Exists = True AndAlso HasExclusiveAccess("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp") = True Then
                 ' The stream is closed right after loading, so the art file is not left open
                 ' by the preview.
-                vs = New FileStream("C:\" & Me.TreeView1.SelectedNode.FullPath & "\albumart.bmp", FileMode.Open, FileAccess.ReadWrite)
-                Dim tmpImage As Image = Image.FromStream(vs)
+                bmpstream = New FileStream("C:\" & Me.TreeView1.SelectedNode.FullPath & "\albumart.bmp", FileMode.Open, FileAccess.ReadWrite)
+                Dim tmpImage As Image = Image.FromStream(bmpstream)
                 PictureBox1.Image = tmpImage
-                vs.Close()
+                bmpstream.Close()
             End If
             ' The jpg is loaded after the bmp, so when both exist the preview shows the jpg,
             ' while the album view icon shows the bmp.
             If albumresult.Exists Then
                 If HasExclusiveAccess("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg") = True Then
-                    Dim hd0 As FileStream
-                    hd0 = New FileStream("C:\" & Me.TreeView1.SelectedNode.FullPath & "\albumart.jpg", FileMode.Open, FileAccess.ReadWrite)
-                    Dim tmpImage As Image = Image.FromStream(hd0)
+                    Dim jpgstream As FileStream
+                    jpgstream = New FileStream("C:\" & Me.TreeView1.SelectedNode.FullPath & "\albumart.jpg", FileMode.Open, FileAccess.ReadWrite)
+                    Dim tmpImage As Image = Image.FromStream(jpgstream)
                     PictureBox1.Image = tmpImage
-                    hd0.Close()
+                    jpgstream.Close()
                 End If
             End If
         Else
@@ -307,7 +306,6 @@ Partial Public Class form1
 
         Try
 
-            Dim myselect As New Point(e.X, e.Y)
             If e.Button = System.Windows.Forms.MouseButtons.Right Then
                 'select the node in filetreeview on right click
                 Me.TreeView1.SelectedNode = Me.GetNode(myselecteditem.Text, TreeView1.Nodes)
@@ -316,12 +314,12 @@ Partial Public Class form1
                     Exit Sub
                 Else
                     MenuItem22.Enabled = False
-                    Dim v3bmp As FileInfo
-                    Dim v3album As FileInfo
-                    v3bmp = New FileInfo("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp")
-                    v3album = New FileInfo("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg")
+                    Dim bmpart As FileInfo
+                    Dim albumart As FileInfo
+                    bmpart = New FileInfo("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.bmp")
+                    albumart = New FileInfo("C:\" & Me.TreeView1.SelectedNode.FullPath & "\" & "albumart.jpg")
 
-                    If v3album.Exists Or v3bmp.Exists Then
+                    If albumart.Exists Or bmpart.Exists Then
                         MenuItem34.Enabled = True 'enable Delete Album Art context menu option, as a piece of Album Art exists
                         MenuItem33.Enabled = False
                     Else
@@ -619,7 +617,6 @@ Partial Public Class form1
         Dim datafromdrop As String
         Dim readfileinfo As FileInfo
         For Each datafromdrop In droppedfiles
-            droppedfiles.GetValue(0).ToString()
             readfileinfo = New FileInfo(datafromdrop)
             ' Each pass overwrites the text, so after a multi-file drop the box holds the last
             ' file's full path.

@@ -275,7 +275,6 @@ Partial Public Class form1
         ' The array is sized to the selection. With nothing selected its upper bound is -1 and the
         ' loop does not run.
         Dim saData(ListView1.SelectedItems.Count - 1) As String
-        Dim ctr As Integer = ListView1.SelectedItems.Count
         For c = 0 To UBound(saData)
 
             ' Subitem 2 holds the full path set by the search.

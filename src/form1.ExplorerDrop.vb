@@ -37,7 +37,6 @@ Partial Public Class form1
         Dim fi1 As String
         Dim mstrdirectory As String
         For Each fi1 In s
-            Dim strsource As String = s.GetValue(0).ToString
             Dim finfo1 As New FileInfo(fi1)
             TextBox1.Text = finfo1.Name
             ' The destination is C:\ plus the node's FullPath, so the tree's node names must match

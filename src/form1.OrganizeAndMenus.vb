@@ -366,9 +366,9 @@ Partial Public Class form1
     Private Sub ListView1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListView1.MouseUp
 
         If e.Button = MouseButtons.Right Then
-            Dim angel As New Point(e.X, e.Y)
+            Dim thePoint As New Point(e.X, e.Y)
             'Note: e.X and e.Y represent the location of the cursor
-            ContextMenu2.Show(Me.ListView1, angel)
+            ContextMenu2.Show(Me.ListView1, thePoint)
 
         End If
     End Sub

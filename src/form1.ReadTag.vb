@@ -104,23 +104,23 @@ Partial Public Class form1
 
 duration:
         If Lblbitrate.Text <> "" Then
-            Dim l As Integer
-            Dim nx2 As Integer
-            Dim kb As Long
+            Dim totalseconds As Integer
+            Dim seconds As Integer
+            Dim bits As Long
             Dim time As Double
-            ' kb holds bits in a Long, so files over 268,435,455 bytes fit too.
-            kb = FileLen(filename) * 8
+            ' The length in bits is a Long, so files over 268,435,455 bytes fit too.
+            bits = FileLen(filename) * 8
 
             ' Bitrate is in kbit/s: 4,000,000 bytes at 128 gives 32,000,000 / 128,000 = 250 s,
             ' shown as "4:10".
-            l = CInt(kb / (CDbl(Lblbitrate.Text) * 1000))
-            nx2 = l Mod 60
-            time = l / 60
+            totalseconds = CInt(bits / (CDbl(Lblbitrate.Text) * 1000))
+            seconds = totalseconds Mod 60
+            time = totalseconds / 60
 
-            If nx2 < 10 Then
-                Lblduration.Text = Int(time) & ":0" & CStr((nx2))
+            If seconds < 10 Then
+                Lblduration.Text = Int(time) & ":0" & CStr((seconds))
             Else
-                Lblduration.Text = Int(time) & ":" & CStr((nx2))
+                Lblduration.Text = Int(time) & ":" & CStr((seconds))
 
             End If
         Else

@@ -35,13 +35,13 @@ Partial Public Class form1
     ''' </summary>
     Sub writeheader() 'write the entire tag to the file
         Dim i As Integer
-        Dim outputheader As String
+        Dim outputtitle As String
         Dim outputartist As String
         Dim outputyear As String
         Dim outputcomments As String
         Dim outputalbum As String
         Dim outputgenre As String
-        Dim klement(30) As Byte
+        Dim atitle(30) As Byte
         Dim aartist(30) As Byte
         Dim aalbum(30) As Byte
         Dim ayear(4) As Byte
@@ -89,15 +89,15 @@ Partial Public Class form1
 
                 ' PadRight only lengthens, and the loop copies just the first 30 characters,
                 ' so longer titles are cut. "Abc" is stored as "Abc" plus 27 spaces.
-                outputheader = outputheader + TextTitle.Text.PadRight(30)
+                outputtitle = outputtitle + TextTitle.Text.PadRight(30)
                 i = 0
                 Do Until i > 29
                     ' Asc gives the character code in the system ANSI code page, so each
                     ' character becomes one byte.
-                    klement(i) = Asc(outputheader(i))
+                    atitle(i) = Asc(outputtitle(i))
                     i = i + 1
                 Loop
-                FileInput.Write(klement, 0, 30)
+                FileInput.Write(atitle, 0, 30)
                 outputartist = outputartist + TextArtist.Text.PadRight(30)
                 i = 0
 
@@ -148,13 +148,13 @@ Partial Public Class form1
         ' -95, album -65, year -35, comment -31, genre -1. In the 1000-byte example the title
         ' starts at 875.
         FileInput.Position = FileLen(filename) - 125
-        outputheader = outputheader + TextTitle.Text.PadRight(30)
+        outputtitle = outputtitle + TextTitle.Text.PadRight(30)
         i = 0
         Do
-            klement(i) = Asc(outputheader(i))
+            atitle(i) = Asc(outputtitle(i))
             i = i + 1
         Loop Until i > 29
-        FileInput.Write(klement, 0, 30)
+        FileInput.Write(atitle, 0, 30)
 
         FileInput.Position = FileLen(filename) - 95
         outputartist = outputartist + TextArtist.Text.PadRight(30)
@@ -285,7 +285,7 @@ Partial Public Class form1
     Sub writeAlbum()
         Dim i As Integer
         Dim output As String
-        Dim outputArtist(30) As Byte
+        Dim outputalbum(30) As Byte
         i = 0
         If filename = "" Then
             Exit Sub
@@ -305,11 +305,11 @@ Partial Public Class form1
 
         i = 0
         Do
-            outputArtist(i) = Asc(output(i))
+            outputalbum(i) = Asc(output(i))
             i = i + 1
         Loop While i <= 29
 
-        fileinput.Write(outputArtist, 0, 30)
+        fileinput.Write(outputalbum, 0, 30)
         fileinput.Close()
         binaryinput.Close()
     End Sub
@@ -582,15 +582,15 @@ Partial Public Class form1
     ''' and the destination is C:\ plus the target node's FullPath plus the file name.
     ''' </summary>
     Sub copyfilelview1(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
-        Dim treeview2 As TreeView = sender
+        Dim tree As TreeView = sender
         Dim child As TreeNode
-        Dim Path As System.IO.FileInfo
+        Dim droppedfile As System.IO.FileInfo
         Dim filepath As String
-        Dim Point As Point = treeview2.PointToClient(New Point(e.X, e.Y))
+        Dim Point As Point = tree.PointToClient(New Point(e.X, e.Y))
         ' Only a text drag names a file to take; a file drop moves nothing here.
         If Not e.Data.GetDataPresent(DataFormats.Text) Then Exit Sub
         filepath = e.Data.GetData(DataFormats.Text).ToString
-        Path = New System.IO.FileInfo(filepath)
+        droppedfile = New System.IO.FileInfo(filepath)
         treeview1.SelectedNode = CType(sender, TreeView).GetNodeAt(Point)
         If treeview1.SelectedNode Is Nothing Then Exit Sub
         If treeview1.SelectedNode.ImageIndex <> 1 Then
@@ -601,17 +601,17 @@ Partial Public Class form1
         End If
         ' When getcdromstate returns True the file is copied and the source stays; otherwise
         ' it is moved. A file of that name already in the target folder stops the drop.
-        If TargetTaken(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString) Then Exit Sub
+        If TargetTaken(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + droppedfile.Name) Then Exit Sub
         If getcdromstate() = True Then
             Windows.Forms.Cursor.Current = Cursors.WaitCursor
-            System.IO.File.Copy(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString)
+            System.IO.File.Copy(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + droppedfile.Name)
             Windows.Forms.Cursor.Current = Cursors.Default
-        Else : System.IO.File.Move(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString)
+        Else : System.IO.File.Move(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + droppedfile.Name)
         End If
         ' The dragged row is taken to be the first selected row, and that row is removed from
         ' the list.
         listview1.Items.RemoveAt(listview1.SelectedItems.Item(0).Index)
-        child = New TreeNode(Path.Name)
+        child = New TreeNode(droppedfile.Name)
         ' Image index 3 marks a file node.
         child.ImageIndex = 3
         child.SelectedImageIndex = 3
@@ -632,13 +632,13 @@ Partial Public Class form1
     ''' equals the dropped file's name.
     ''' </summary>
     Sub copyfilelview2(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
-        Dim treeview2 As TreeView = sender
+        Dim tree As TreeView = sender
         Dim filepath As String
-        Dim Point As Point = treeview2.PointToClient(New Point(e.X, e.Y))
+        Dim Point As Point = tree.PointToClient(New Point(e.X, e.Y))
         filepath = e.Data.GetData(DataFormats.Text).ToString
         TextBox1.Text = filepath
-        Dim Path As System.IO.FileInfo
-        Path = New System.IO.FileInfo(filepath)
+        Dim droppedfile As System.IO.FileInfo
+        droppedfile = New System.IO.FileInfo(filepath)
         If CType(sender, TreeView).GetNodeAt(Point) Is Nothing Then tv1drag = False : Exit Sub
         treeview1.SelectedNode = GetNode(CType(sender, TreeView).GetNodeAt(Point).Text, treeview1.Nodes)
         treeview1.SelectedNode.EnsureVisible()
@@ -655,17 +655,17 @@ Partial Public Class form1
             tv1drag = False
             Exit Sub
 
-        Else : If listview2.SelectedItems.Item(0).Text = Path.Name Then
+        Else : If listview2.SelectedItems.Item(0).Text = droppedfile.Name Then
 
                 ' Another file of this name in the target folder stops the drop.
-                If TargetTaken(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString) Then tv1drag = False : Exit Sub
-                System.IO.File.Move(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString)
+                If TargetTaken(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + droppedfile.Name) Then tv1drag = False : Exit Sub
+                System.IO.File.Move(filepath, "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + droppedfile.Name)
 
                 ' A drop onto the folder the file already lives in leaves the list and tree
                 ' unchanged.
-                If filepath = "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + Path.Name.ToString Then Exit Sub
+                If filepath = "C:" + "\" + treeview1.SelectedNode.FullPath + "\" + droppedfile.Name Then Exit Sub
                 listview2.Items.RemoveAt(listview2.SelectedItems.Item(0).Index)
-                child = New TreeNode(Path.Name)
+                child = New TreeNode(droppedfile.Name)
                 child.ImageIndex = 3
                 child.SelectedImageIndex = 3
                 treeview1.SelectedNode.Nodes.Add(child)
