@@ -120,11 +120,11 @@ Partial Public Class form1
         TextBox1.Text = CStr(TreeView1.SelectedNode.Index)
 
         ' Another file of this name in the album stops the drop.
-        If TargetTaken(lv3filetocopy, "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name.ToString) Then Exit Sub
+        If TargetTaken(lv3filetocopy, "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name) Then Exit Sub
         ' The move happens before the path comparison, so the list and tree updates below run
         ' only when the file really changed folder.
-        System.IO.File.Move(lv3filetocopy, "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name.ToString)
-        If lv3filetocopy <> "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name.ToString Then
+        System.IO.File.Move(lv3filetocopy, "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name)
+        If lv3filetocopy <> "C:\" & TreeView1.SelectedNode.FullPath & "\" & movefile.Name Then
 
             ' The selected row in ListView2, when it holds the dragged file, is removed because
             ' the file no longer lives in the shown folder.
@@ -262,7 +262,7 @@ Partial Public Class form1
         ' A press on empty space returns after collapsing Panel2, before any selection
         ' changes.
         If myselecteditem Is Nothing Then Exit Sub
-        TextBox1.Text = CStr(myselecteditem.Text)
+        TextBox1.Text = myselecteditem.Text
         Me.TreeView1.SelectedNode = Me.GetNode(myselecteditem.Text, Me.TreeView1.Nodes)
         Dim bmpresult As FileInfo
         Dim albumresult As FileInfo

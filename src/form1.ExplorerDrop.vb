@@ -41,11 +41,11 @@ Partial Public Class form1
             TextBox1.Text = finfo1.Name
             ' The destination is C:\ plus the node's FullPath, so the tree's node names must match
             ' the real folder layout under C:\. A file whose name is already there is skipped.
-            If File.Exists("C:\" & TreeView1.SelectedNode.FullPath & "\" & finfo1.Name.ToString) Then
+            If File.Exists("C:\" & TreeView1.SelectedNode.FullPath & "\" & finfo1.Name) Then
                 MsgBox(finfo1.Name & " already exists in this folder.", MsgBoxStyle.Exclamation, "Copy error")
                 Continue For
             End If
-            File.Move(finfo1.FullName, "C:\" & TreeView1.SelectedNode.FullPath & "\" & finfo1.Name.ToString)
+            File.Move(finfo1.FullName, "C:\" & TreeView1.SelectedNode.FullPath & "\" & finfo1.Name)
             child = New TreeNode(finfo1.Name)
             ' Image index 3 is not 1, so a newly added file node is never accepted as a drop
             ' target.

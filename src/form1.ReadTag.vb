@@ -118,9 +118,9 @@ duration:
             time = totalseconds / 60
 
             If seconds < 10 Then
-                Lblduration.Text = Int(time) & ":0" & CStr((seconds))
+                Lblduration.Text = Int(time) & ":0" & CStr(seconds)
             Else
-                Lblduration.Text = Int(time) & ":" & CStr((seconds))
+                Lblduration.Text = Int(time) & ":" & CStr(seconds)
 
             End If
         Else

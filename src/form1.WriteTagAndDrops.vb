@@ -100,8 +100,6 @@ Partial Public Class form1
                 FileInput.Write(atitle, 0, 30)
                 outputartist = outputartist + TextArtist.Text.PadRight(30)
                 i = 0
-
-                i = 0
                 Do
                     aartist(i) = Asc(outputartist(i))
                     i = i + 1
@@ -110,16 +108,12 @@ Partial Public Class form1
 
                 outputalbum = outputalbum + TextAlbum.Text.PadRight(30)
                 i = 0
-
-                i = 0
                 Do
                     aalbum(i) = (Asc(outputalbum.Chars(i)))
                     i = i + 1
                 Loop Until i > 29
                 FileInput.Write(aalbum, 0, 30)
                 outputyear = outputyear + TextYear.Text.PadRight(4)
-                i = 0
-
                 i = 0
                 Do
                     ayear(i) = Asc(outputyear.Chars(i))
@@ -159,8 +153,6 @@ Partial Public Class form1
         FileInput.Position = FileLen(filename) - 95
         outputartist = outputartist + TextArtist.Text.PadRight(30)
         i = 0
-
-        i = 0
         Do
             aartist(i) = Asc(outputartist(i))
             i = i + 1
@@ -169,8 +161,6 @@ Partial Public Class form1
 
         FileInput.Position = FileLen(filename) - 65
         outputalbum = outputalbum + TextAlbum.Text.PadRight(30)
-        i = 0
-
         i = 0
         Do
             aalbum(i) = (Asc(outputalbum.Chars(i)))
@@ -183,8 +173,6 @@ Partial Public Class form1
         ' "20245" keeps only "2024".
         outputyear = outputyear + TextYear.Text.PadRight(4)
         i = 0
-
-        i = 0
         Do
             ayear(i) = Asc(outputyear.Chars(i))
             i = i + 1
@@ -193,8 +181,6 @@ Partial Public Class form1
 
         FileInput.Position = FileLen(filename) - 31
         outputcomments = outputcomments + TextComments.Text.PadRight(30)
-        i = 0
-
         i = 0
         Do
             acomments(i) = Asc(outputcomments.Chars(i))
@@ -268,8 +254,6 @@ Partial Public Class form1
         output = output + TextArtist.Text.PadRight(30)
 
         i = 0
-
-        i = 0
         Do
             outputartist(i) = Asc(output(i))
             i = i + 1
@@ -302,8 +286,6 @@ Partial Public Class form1
         output = output + TextAlbum.Text.PadRight(30)
 
         i = 0
-
-        i = 0
         Do
             outputalbum(i) = Asc(output(i))
             i = i + 1
@@ -334,8 +316,6 @@ Partial Public Class form1
 
         fileinput.Position = FileLen(filename) - 35
         output = output + TextYear.Text.PadRight(4)
-        i = 0
-
         i = 0
         Do
             outputyear(i) = Asc(output.Chars(i))
