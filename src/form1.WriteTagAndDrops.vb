@@ -89,7 +89,7 @@ Partial Public Class form1
 
                 ' PadRight only lengthens, and the loop copies just the first 30 characters,
                 ' so longer titles are cut. "Abc" is stored as "Abc" plus 27 spaces.
-                outputtitle = outputtitle + TextTitle.Text.PadRight(30)
+                outputtitle = TextTitle.Text.PadRight(30)
                 i = 0
                 Do Until i > 29
                     ' Asc gives the character code in the system ANSI code page, so each
@@ -98,7 +98,7 @@ Partial Public Class form1
                     i = i + 1
                 Loop
                 FileInput.Write(atitle, 0, 30)
-                outputartist = outputartist + TextArtist.Text.PadRight(30)
+                outputartist = TextArtist.Text.PadRight(30)
                 i = 0
                 Do
                     aartist(i) = Asc(outputartist(i))
@@ -106,14 +106,14 @@ Partial Public Class form1
                 Loop While i <= 29
                 FileInput.Write(aartist, 0, 30)
 
-                outputalbum = outputalbum + TextAlbum.Text.PadRight(30)
+                outputalbum = TextAlbum.Text.PadRight(30)
                 i = 0
                 Do
                     aalbum(i) = (Asc(outputalbum.Chars(i)))
                     i = i + 1
                 Loop Until i > 29
                 FileInput.Write(aalbum, 0, 30)
-                outputyear = outputyear + TextYear.Text.PadRight(4)
+                outputyear = TextYear.Text.PadRight(4)
                 i = 0
                 Do
                     ayear(i) = Asc(outputyear.Chars(i))
@@ -142,7 +142,7 @@ Partial Public Class form1
         ' -95, album -65, year -35, comment -31, genre -1. In the 1000-byte example the title
         ' starts at 875.
         FileInput.Position = FileLen(filename) - 125
-        outputtitle = outputtitle + TextTitle.Text.PadRight(30)
+        outputtitle = TextTitle.Text.PadRight(30)
         i = 0
         Do
             atitle(i) = Asc(outputtitle(i))
@@ -151,7 +151,7 @@ Partial Public Class form1
         FileInput.Write(atitle, 0, 30)
 
         FileInput.Position = FileLen(filename) - 95
-        outputartist = outputartist + TextArtist.Text.PadRight(30)
+        outputartist = TextArtist.Text.PadRight(30)
         i = 0
         Do
             aartist(i) = Asc(outputartist(i))
@@ -160,7 +160,7 @@ Partial Public Class form1
         FileInput.Write(aartist, 0, 30)
 
         FileInput.Position = FileLen(filename) - 65
-        outputalbum = outputalbum + TextAlbum.Text.PadRight(30)
+        outputalbum = TextAlbum.Text.PadRight(30)
         i = 0
         Do
             aalbum(i) = (Asc(outputalbum.Chars(i)))
@@ -171,7 +171,7 @@ Partial Public Class form1
         FileInput.Position = FileLen(filename) - 35
         ' The year holds exactly 4 bytes, so "99" is stored as "99" plus two spaces and
         ' "20245" keeps only "2024".
-        outputyear = outputyear + TextYear.Text.PadRight(4)
+        outputyear = TextYear.Text.PadRight(4)
         i = 0
         Do
             ayear(i) = Asc(outputyear.Chars(i))
@@ -180,7 +180,7 @@ Partial Public Class form1
         FileInput.Write(ayear, 0, 4)
 
         FileInput.Position = FileLen(filename) - 31
-        outputcomments = outputcomments + TextComments.Text.PadRight(30)
+        outputcomments = TextComments.Text.PadRight(30)
         i = 0
         Do
             acomments(i) = Asc(outputcomments.Chars(i))
@@ -191,7 +191,7 @@ Partial Public Class form1
         FileInput.Position = FileLen(filename) - 1
         ' The stored genre number is the combo box position, so the item order decides which
         ' number each genre gets. With no genre selected 255, ID3v1's "none", is stored.
-        outputgenre = outputgenre + CStr(ComboBox1.SelectedIndex)
+        outputgenre = CStr(ComboBox1.SelectedIndex)
         If ComboBox1.SelectedIndex = -1 Then outputgenre = "255"
         agenre(0) = CByte(outputgenre)
         FileInput.Write(agenre, 0, 1)
@@ -223,7 +223,7 @@ Partial Public Class form1
         binaryinput = New BinaryReader(fileinput)
 
         fileinput.Position = FileLen(filename) - 1
-        output = output + CStr(ComboBox1.SelectedIndex)
+        output = CStr(ComboBox1.SelectedIndex)
         If ComboBox1.SelectedIndex = -1 Then output = "255"
         agenre(0) = CByte(output)
         fileinput.Write(agenre, 0, 1)
@@ -251,7 +251,7 @@ Partial Public Class form1
 
 
         fileinput.Position = FileLen(filename) - 95
-        output = output + TextArtist.Text.PadRight(30)
+        output = TextArtist.Text.PadRight(30)
 
         i = 0
         Do
@@ -283,7 +283,7 @@ Partial Public Class form1
 
 
         fileinput.Position = FileLen(filename) - 65
-        output = output + TextAlbum.Text.PadRight(30)
+        output = TextAlbum.Text.PadRight(30)
 
         i = 0
         Do
@@ -315,7 +315,7 @@ Partial Public Class form1
         binaryinput = New BinaryReader(fileinput)
 
         fileinput.Position = FileLen(filename) - 35
-        output = output + TextYear.Text.PadRight(4)
+        output = TextYear.Text.PadRight(4)
         i = 0
         Do
             outputyear(i) = Asc(output.Chars(i))
