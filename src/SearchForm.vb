@@ -15,7 +15,6 @@ Partial Public Class SearchForm
 
     'sets up variable for use in rest of program
 
-    Dim mainForm As New form1
     Dim bDirError As Boolean = False
     Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
         'enables search button when a drive is selected
