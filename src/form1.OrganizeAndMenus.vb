@@ -13,7 +13,6 @@ Partial Public Class form1
         Handles MenuItem7.Click
 
 
-
         expandednodeslist.Items.Clear()
 
         ' A checked item means the form is in reorganize mode. This branch therefore returns to
